@@ -724,7 +724,7 @@ Public Class clsUpload
                     Or Date.Today.DayOfWeek = DayOfWeek.Sunday And InStr(SyncDays, ";Sunday;") > 0 _
                     Or Replace(SyncDays, ";", "") = "" Then
                     If mdgvStatus.Cells("colStatusLastUploaded").Value <> "" Then
-                        Dim intHours As DateTime = DateAdd(DateInterval.Hour, SyncInterval, CDate((Format(CDate(mdgvStatus.Cells("colStatusLastUploaded").Value), "dd/MMM/yyyy hh:mm:ss tt"))))
+                        Dim intHours As DateTime = DateAdd(DateInterval.Hour, Val(SyncInterval), CDate((Format(CDate(mdgvStatus.Cells("colStatusLastUploaded").Value), "dd/MMM/yyyy hh:mm:ss tt"))))
                         If CDate((Format(CDate(mdgvStatus.Cells("colStatusLastUploaded").Value), "dd/MMM/yyyy hh:mm:ss tt"))) >= Format(Date.Now, "dd/MMM/yyyy") & " " & Format(CDate(SyncStartTime), "hh:mm:ss tt") _
                             And CDate((Format(CDate(mdgvStatus.Cells("colStatusLastUploaded").Value), "dd/MMM/yyyy hh:mm:ss tt"))) < Format(Date.Now, "dd/MMM/yyyy") & " " & Format(CDate(SyncEndTime), "hh:mm:ss tt") Then
 

@@ -20,6 +20,9 @@ Module mdlMain
     Public strAppSettingsFile As String = Application.StartupPath & "\MobileAppSettings.ini"
     Public strAppSettings() As String
 
+    Public Sub Main()
+        Application.Run(New frmCloudSyncV2)
+    End Sub
 
     ''' <summary>
     ''' Replaces the caller's variable with a new connection opened from connectionstring.

@@ -75,7 +75,7 @@ Public Class sqlControl
     ''' Default property: obj("Column") returns that column of the current row as text. Setting
     ''' it only shows a balloon, and the value is discarded.
     ''' </summary>
-    Default Property FieldValue(ByVal FieldName As String) As String
+    Default Property Item(ByVal FieldName As String) As String
         Get
             Return fields(FieldName)
         End Get
