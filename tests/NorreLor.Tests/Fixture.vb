@@ -48,4 +48,11 @@ Friend Module Fixture
         GetType(Control).GetMethod("OnClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(control, New Object() {EventArgs.Empty})
         Application.DoEvents()
     End Sub
+
+    ''' <summary>Raises a grid cell's CellContentClick as a mouse click on it does.</summary>
+    Public Sub ClickCell(grid As DataGridView, column As String, row As Integer)
+        grid.CurrentCell = grid(column, row)
+        GetType(DataGridView).GetMethod("OnCellContentClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(grid, New Object() {New DataGridViewCellEventArgs(grid.Columns(column).Index, row)})
+        Application.DoEvents()
+    End Sub
 End Module
