@@ -186,6 +186,7 @@ Partial Public Class frmCloudSyncV2
                     AddLog("Check cloud settings configuration file for incorrect parameters. Error details : " & Err.Description, True)
                 End Try
             Loop Until strLocalConnection Is Nothing
+            strReadText.Close()
 
             ' Upload objects and thread slots are created afresh, so references from an earlier
             ' load are discarded. The row arrays keep their previous entries.

@@ -342,7 +342,7 @@ Partial Public Class frmCloudSyncV2
                     Application.DoEvents()
                     Exit Sub
                 Else
-                    dgvUpload.Rows(dgvUpload.CurrentRow.Index).Cells("colStart").Value = "4"
+                    dgvUpload.Rows(dgvUpload.CurrentRow.Index).Cells("colStart").Value = "<"
                     Application.DoEvents()
                     StartSync(False, e.RowIndex, False)
                     ManageServices()
@@ -365,6 +365,8 @@ Partial Public Class frmCloudSyncV2
                     End If
                 End If
                 ManageServices()
+                ' As in Manual mode, the column checks below would start the stopped row again.
+                Exit Sub
             End If
         Catch ex As Exception
 
@@ -454,6 +456,11 @@ Partial Public Class frmCloudSyncV2
         Catch ex As Exception
 
         End Try
+    End Sub
+
+    Private Sub Button6_Click(sender As Object, e As EventArgs) Handles Button6.Click
+        ' Minimize to Sys tray: hides the window as closing it does; the tray menu's Open shows it.
+        Me.Hide()
     End Sub
 
     Private Sub OpenToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles OpenToolStripMenuItem.Click

@@ -1,0 +1,28 @@
+Public Class WindowTests
+    <Fact>
+    Public Sub CloseAndMinimizeHideTheWindow()
+        Prepare({"CompA^^^srv^^^webSrv^^^Web"})
+        Using form = OpenWindow()
+            form.Close()
+            Assert.False(form.Visible)
+            Assert.False(form.IsDisposed)
+            form.Show()
+            ClickOn(form.Button6)
+            Assert.False(form.Visible)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub TrayMenuOpensAndRestarts()
+        Prepare({"CompA^^^srv^^^webSrv^^^Web"})
+        Using form = OpenWindow()
+            form.Hide()
+            form.OpenToolStripMenuItem.PerformClick()
+            Assert.True(form.Visible)
+            File.AppendAllLines(strCredentialsFileName, {"CompB^^^srv^^^webSrv^^^Web"})
+            form.RestartStripMenuItem.PerformClick()
+            Assert.Equal(2, form.dgvUpload.RowCount)
+            Assert.Contains("Connection^^^CompB^^^srv^^^Web^^^webSrv@@@", Settings())
+        End Using
+    End Sub
+End Class
