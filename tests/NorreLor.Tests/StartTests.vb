@@ -2,6 +2,8 @@ Public Class StartTests
     <Fact>
     Public Sub CredentialsLinesBecomeRowsAndIdleSettings()
         Prepare({"CompA^^^srvA^^^webSrvA^^^WebA", "CompB///srvB///webSrvB///WebB"})
+        Dim run = Microsoft.Win32.Registry.CurrentUser.CreateSubKey("SOFTWARE\Microsoft\Windows\CurrentVersion\Run")
+        run.DeleteValue("NorreLor", False)
         Using form = OpenWindow()
             Assert.Equal(2, form.dgvUpload.RowCount)
             Assert.Equal(2, form.dgvStatus.RowCount)
@@ -9,6 +11,7 @@ Public Class StartTests
             Assert.Equal("WebB", form.dgvStatus("colStatusWebDB", 1).Value)
             Assert.Contains("Connection^^^CompA^^^srvA^^^WebA^^^webSrvA@@@CompA^^^srvA^^^WebA^^^webSrvA^^^Idle", Settings())
             Assert.Contains("Connection^^^CompB^^^srvB^^^WebB^^^webSrvB@@@CompB^^^srvB^^^WebB^^^webSrvB^^^Idle", Settings())
+            Assert.Equal(Application.ExecutablePath, run.GetValue("NorreLor"))
         End Using
     End Sub
 
