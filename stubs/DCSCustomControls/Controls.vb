@@ -13,23 +13,12 @@ End Class
 
 Public Class DateTimePickerDCS
     Inherits DateTimePicker
-    Private mFocus As New FocusColors(Me)
     Public Property FocusBackColor As Color
-        Get
-            Return mFocus.BackColor
-        End Get
-        Set(value As Color)
-            mFocus.BackColor = value
-        End Set
-    End Property
     Public Property FocusForeColor As Color
-        Get
-            Return mFocus.ForeColor
-        End Get
-        Set(value As Color)
-            mFocus.ForeColor = value
-        End Set
-    End Property
+
+    Public Sub New()
+        FocusColors.Apply(Me, Function() FocusBackColor, Function() FocusForeColor)
+    End Sub
     ''' <summary>The picker's value, as the designer sets it beside Value.</summary>
     Public Property ValueFormatted As Date
         Get
@@ -43,23 +32,12 @@ End Class
 
 Public Class CheckedListBoxDCS
     Inherits CheckedListBox
-    Private mFocus As New FocusColors(Me)
     Public Property FocusBackColor As Color
-        Get
-            Return mFocus.BackColor
-        End Get
-        Set(value As Color)
-            mFocus.BackColor = value
-        End Set
-    End Property
     Public Property FocusForeColor As Color
-        Get
-            Return mFocus.ForeColor
-        End Get
-        Set(value As Color)
-            mFocus.ForeColor = value
-        End Set
-    End Property
+
+    Public Sub New()
+        FocusColors.Apply(Me, Function() FocusBackColor, Function() FocusForeColor)
+    End Sub
     Public Property StrictItemSelect As Boolean
 End Class
 
@@ -67,21 +45,18 @@ End Class
 ''' Gives a control the focus colours while it has the focus and puts its own colours back when
 ''' it loses it.
 ''' </summary>
-Friend Class FocusColors
-    Public BackColor As Color = Color.Empty
-    Public ForeColor As Color = Color.Empty
-    Private mSavedBack, mSavedFore As Color
-
-    Public Sub New(ctl As Control)
+Friend Module FocusColors
+    Public Sub Apply(ctl As Control, backColor As Func(Of Color), foreColor As Func(Of Color))
+        Dim savedBack, savedFore As Color
         AddHandler ctl.Enter, Sub()
-                                  mSavedBack = ctl.BackColor
-                                  mSavedFore = ctl.ForeColor
-                                  If Not BackColor.IsEmpty Then ctl.BackColor = BackColor
-                                  If Not ForeColor.IsEmpty Then ctl.ForeColor = ForeColor
+                                  savedBack = ctl.BackColor
+                                  savedFore = ctl.ForeColor
+                                  If Not backColor().IsEmpty Then ctl.BackColor = backColor()
+                                  If Not foreColor().IsEmpty Then ctl.ForeColor = foreColor()
                               End Sub
         AddHandler ctl.Leave, Sub()
-                                  ctl.BackColor = mSavedBack
-                                  ctl.ForeColor = mSavedFore
+                                  ctl.BackColor = savedBack
+                                  ctl.ForeColor = savedFore
                               End Sub
     End Sub
-End Class
+End Module
