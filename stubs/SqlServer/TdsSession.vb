@@ -5,7 +5,7 @@ Imports Mono.Data.Sqlite
 
 Friend Class TdsSession
     Private Const PacketSize As Integer = 4096
-    Private Const DoneMore As UShort = &H1, DoneError As UShort = &H2, DoneCount As UShort = &H10, DoneAttention As UShort = &H20
+    Private Const DoneMore As UShort = &H1, DoneError As UShort = &H2, DoneCount As UShort = &H10
     Private Const CmdSelect As UShort = &HC1, CmdInsert As UShort = &HC3, CmdDelete As UShort = &HC4, CmdUpdate As UShort = &HC5
     ' Latin1_General_CI_AS
     Private Shared ReadOnly Collation As Byte() = {&H9, &H4, &HD0, &H0, &H34}
@@ -35,7 +35,6 @@ Friend Class TdsSession
                     Case &H10 : Login(message)
                     Case &H1 : Batch(message)
                     Case &HE : TransactionRequest(message)
-                    Case &H6 : Send(Token(Sub(w) WriteDone(w, DoneAttention, 0, 0)))
                     Case Else : Send(Failure("Request type " & type & " is not supported."))
                 End Select
             Loop
