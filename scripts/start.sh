@@ -10,5 +10,12 @@ mkdir -p ~/.mono/registry/CurrentUser/software/microsoft/windows/currentversion/
 if [ -n "${DISPLAY:-}" ]; then
   exec mono "$root/src/bin/Release/net48/NorreLor.exe"
 else
-  exec xvfb-run -a -s "-screen 0 1280x1024x24" mono "$root/src/bin/Release/net48/NorreLor.exe"
+  # A system tray on the virtual display, for the tray icon and its menu (Open, Exit, Restart).
+  if ! command -v trayer >/dev/null; then
+    apt-get update -q
+    DEBIAN_FRONTEND=noninteractive apt-get install -y -q trayer
+  fi
+  exec xvfb-run -a -s "-screen 0 1280x1024x24" bash -c \
+    'trayer --edge bottom --align right --widthtype pixel --width 200 --height 32 & exec mono "$0"' \
+    "$root/src/bin/Release/net48/NorreLor.exe"
 fi

@@ -468,9 +468,12 @@ Partial Public Class frmCloudSyncV2
     End Sub
 
     Private Sub CloseToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles CloseToolStripMenuItem.Click
-        ' End stops the process at once without raising FormClosing, so blnCloseApp is set first.
+        ' Application.Exit raises FormClosing, so blnCloseApp is set first to let the window close;
+        ' the message loop then ends and Main returns. The tray icon is disposed here: Mono's
+        ' NotifyIcon is not held by components, and left to its finalizer it reaches X11 at shutdown.
         blnCloseApp = True
-        End
+        nicCloudConsole.Dispose()
+        Application.Exit()
     End Sub
 
     Private Sub RestartStripMenuItem_Click(sender As Object, e As EventArgs) Handles RestartStripMenuItem.Click

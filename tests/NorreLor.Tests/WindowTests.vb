@@ -25,4 +25,20 @@ Public Class WindowTests
             Assert.Contains("Connection^^^CompB^^^srv^^^Web^^^webSrv@@@", Settings())
         End Using
     End Sub
+
+    <Fact>
+    Public Sub TrayMenuExitClosesTheWindowAndTrayIconForGood()
+        Prepare({"CompA^^^srv^^^webSrv^^^Web"})
+        Dim form = OpenWindow()
+        Dim trayIconDisposed = False
+        AddHandler form.nicCloudConsole.Disposed, Sub() trayIconDisposed = True
+        Try
+            form.CloseToolStripMenuItem.PerformClick()
+            Application.DoEvents()
+            Assert.True(form.IsDisposed)
+            Assert.True(trayIconDisposed)
+        Finally
+            blnCloseApp = False
+        End Try
+    End Sub
 End Class
