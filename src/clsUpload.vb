@@ -36,6 +36,7 @@ Public Class clsUpload
             Try
                 mcnLocal.ShowExceptionAutomatically = False
                 mcnLocal = New sqlControl("Data Source=" & mstrLocalServer & ";Initial Catalog=" & mstrLocalDB & ";User ID=sa;Password=YOUR_DB_PASSWORD")
+                mcnLocal.n = mNotiIcon
             Catch ex As Exception
                 Try
                     If mcnLocal.Exception <> "" Then
@@ -49,6 +50,7 @@ Public Class clsUpload
             Try
                 mcnLocalUpdate.ShowExceptionAutomatically = False
                 mcnLocalUpdate = New sqlControl("Data Source=" & mstrLocalServer & ";Initial Catalog=" & mstrLocalDB & ";User ID=sa;Password=YOUR_DB_PASSWORD")
+                mcnLocalUpdate.n = mNotiIcon
             Catch ex As Exception
                 Try
                     If mcnLocalUpdate.Exception <> "" Then
@@ -67,6 +69,7 @@ Public Class clsUpload
             End Try
             mcnWeb.ShowExceptionAutomatically = False
             mcnWeb = New sqlControl("Data Source=" & mstrWebServer & ";Initial Catalog=" & mstrWebDB & ";User ID=sa;Password=YOUR_DB_PASSWORD")
+            mcnWeb.n = mNotiIcon
             If mcnWeb.Exception <> "" Then
                 AddLog("Unable to connect " & mstrWebServer & " to Company : " & mstrWebDB, True)
                 strError = strError & mstrWebServer & " : Connection could not be established ; "
@@ -75,7 +78,7 @@ Public Class clsUpload
             If strError = "" Then
                 Return strError
             Else
-                Return ""
+                Return strError
             End If
         Catch ex As Exception
             AddLog("Unable to establish connection " & mstrWebServer & " to Company : " & mstrWebDB, True)
@@ -149,6 +152,7 @@ Public Class clsUpload
                 mdgvStatus.Cells("colStatusStatus").Value = Val(mdgvRow.Cells("colProgress").Value) & " %"
                 AddLog(mdgvRow.Cells("colProgress").Value, True)
                 System.Windows.Forms.Application.DoEvents()
+                tmr.Enabled = True
                 Return False
             End If
 
@@ -189,6 +193,7 @@ Public Class clsUpload
                 mdgvStatus.Cells("colStatusStatus").Value = Val(mdgvRow.Cells("colProgress").Value) & " %"
                 AddLog(mdgvRow.Cells("colProgress").Value, True)
                 System.Windows.Forms.Application.DoEvents()
+                tmr.Enabled = True
                 Return False
             End If
             mdgvRow.Cells("colProgress").Value = "30 % Completed"
@@ -214,7 +219,7 @@ Public Class clsUpload
             AddLog(mdgvRow.Cells("colProgress").Value, True)
             System.Windows.Forms.Application.DoEvents()
 
-            If Vouchers <> "" Then Vouchers = "," & Vouchers
+            If Vouchers <> "" Then Vouchers = "," & Vouchers & ","
 
             If Vouchers = "" Then 'No vouchers are selected for uploading
                 MessageBox.Show("Voucher is not selected for uploading, Select vouchers from settings tab")
@@ -223,6 +228,7 @@ Public Class clsUpload
                 mdgvStatus.Cells("colStatusStatus").Value = Val(mdgvRow.Cells("colProgress").Value) & " %"
                 AddLog(mdgvRow.Cells("colProgress").Value, True)
                 System.Windows.Forms.Application.DoEvents()
+                tmr.Enabled = True
                 Return False
             End If
 
@@ -296,7 +302,9 @@ Public Class clsUpload
                         End If
                     End If
 
-                    mcnWeb.Execute("insert into tblUserMaster(UserID,UserName,Password,GroupID,status)values(" & Val(mcnLocal.Item("UserID")) & ",'" & mcnLocal.Item("UserName") & "','" & ExportPass & "'," & Val(mcnLocal.Item("GroupID")) & ",1)")
+                    mcnWeb.AddParam("@UserName", mcnLocal.Item("UserName"))
+                    mcnWeb.AddParam("@Password", ExportPass & "")
+                    mcnWeb.Execute("insert into tblUserMaster(UserID,UserName,Password,GroupID,status)values(" & Val(mcnLocal.Item("UserID")) & ",@UserName,@Password," & Val(mcnLocal.Item("GroupID")) & ",1)")
 
                     mcnLocal.MoveNext()
                     mdgvRow.Cells("colProgress").Value = "45 % (User : " & mcnLocal.CurrentRow & " / " & mcnLocal.RecordCount & ")"
@@ -475,10 +483,16 @@ Public Class clsUpload
             If blnUploadStock Then
                 mcnLocal.Open("select  CID , MNFID, Manufacturer,Category, ItemId, ItemCode ,Itemname ,  ccid, CostCentre ,TotalQty ,  vALUE  from VwMSStock ")
                 Do While mcnLocal.eof = False
-                    mcnWeb.Execute("Update tblStock set CategoryId='" & mcnLocal.Item("CID") & "',MNFID='" & mcnLocal.Item("MNFID") & "',ItemCode='" & mcnLocal.Item("ItemCode") & "',ItemName='" & mcnLocal.Item("Itemname") & "',CCName='" & mcnLocal.Item("CostCentre") & "',TotalQty='" & mcnLocal.Item("TotalQty") & "',Value='" & mcnLocal.Item("vALUE") & "',Category='" & mcnLocal.Item("Category") & "',Manufacturer='" & mcnLocal.Item("Manufacturer") & "' Where ItemId='" & mcnLocal.Item("ItemId") & "' and CCID='" & mcnLocal.Item("ccid") & "'")
+                    For Each strField As String In {"ItemCode", "Itemname", "CostCentre", "Category", "Manufacturer"}
+                        mcnWeb.AddParam("@" & strField, mcnLocal.Item(strField))
+                    Next
+                    mcnWeb.Execute("Update tblStock set CategoryId='" & mcnLocal.Item("CID") & "',MNFID='" & mcnLocal.Item("MNFID") & "',ItemCode=@ItemCode,ItemName=@Itemname,CCName=@CostCentre,TotalQty='" & mcnLocal.Item("TotalQty") & "',Value='" & mcnLocal.Item("vALUE") & "',Category=@Category,Manufacturer=@Manufacturer Where ItemId='" & mcnLocal.Item("ItemId") & "' and CCID='" & mcnLocal.Item("ccid") & "'")
                     If mcnWeb.RecordCount <= 0 Then
+                        For Each strField As String In {"ItemCode", "Itemname", "CostCentre", "Category", "Manufacturer"}
+                            mcnWeb.AddParam("@" & strField, mcnLocal.Item(strField))
+                        Next
                         mcnWeb.Execute _
-                      ("insert into tblStock(CategoryId,MNFID,ItemId,ItemCode,ItemName,CCID,CCName,TotalQty,Value,Category,Manufacturer)values('" & mcnLocal.Item("CID") & "','" & mcnLocal.Item("MNFID") & "','" & mcnLocal.Item("ItemId") & "','" & mcnLocal.Item("ItemCode") & "','" & mcnLocal.Item("Itemname") & "','" & mcnLocal.Item("ccid") & "','" & mcnLocal.Item("CostCentre") & "','" & mcnLocal.Item("TotalQty") & "','" & mcnLocal.Item("vALUE") & "','" & mcnLocal.Item("Category") & "','" & mcnLocal.Item("Manufacturer") & "')")
+                      ("insert into tblStock(CategoryId,MNFID,ItemId,ItemCode,ItemName,CCID,CCName,TotalQty,Value,Category,Manufacturer)values('" & mcnLocal.Item("CID") & "','" & mcnLocal.Item("MNFID") & "','" & mcnLocal.Item("ItemId") & "',@ItemCode,@Itemname,'" & mcnLocal.Item("ccid") & "',@CostCentre,'" & mcnLocal.Item("TotalQty") & "','" & mcnLocal.Item("vALUE") & "',@Category,@Manufacturer)")
                     End If
                     mcnLocalUpdate.Execute("update tblMobileSyncStatus set status='Done' , " & " syncStatus =0 where TableName='Stock' " & "and ItemId='" & mcnLocal.Item("ItemId") & "' ")
                     System.Windows.Forms.Application.DoEvents()
@@ -525,7 +539,10 @@ Public Class clsUpload
                 Do While mcnLocal.eof = False
                     mcnWeb.Execute("Delete From tblLedger Where LID=" & Val(mcnLocal.Item("LID")) & "")
                     If mcnLocal.Item("activestatus") = 1 Then
-                        mcnWeb.Execute("insert into tblLedger(" & "LID,LaliasName,LName,AccountGroupID,Type,GroupName,Address,Phone,MobileNo,EmailAddress,PLID,CCIDS,StateID,CustomerCardID, AreaID,area,CurrentBalance" & ")" & "values(" & Val(mcnLocal.Item("LID")) & ",'" & mcnLocal.Item("LaliasName") & "','" & mcnLocal.Item("LName") & "'," & Val(mcnLocal.Item("AccountGroupID")) & ",'" & mcnLocal.Item("Type") & "','" & mcnLocal.Item("GroupName") & "','" & mcnLocal.Item("Address") & "','" & mcnLocal.Item("Phone") & "', '" & mcnLocal.Item("MobileNo") & "','" & mcnLocal.Item("EmailAddress") & "'," & Val(mcnLocal.Item("PLID")) & ",'" & mcnLocal.Item("CCIDS") & "'," & Val(mcnLocal.Item("StateID")) & "," & Val(mcnLocal.Item("CustomerCardID")) & ", " & Val(mcnLocal.Item("AreaID")) & ",'" & mcnLocal.Item("Area") & "'," & Val(mcnLocal.Item("CurrentBalance")) & ")")
+                        For Each strField As String In {"LaliasName", "LName", "Type", "GroupName", "Address", "Phone", "MobileNo", "EmailAddress", "CCIDS", "Area"}
+                            mcnWeb.AddParam("@" & strField, mcnLocal.Item(strField))
+                        Next
+                        mcnWeb.Execute("insert into tblLedger(" & "LID,LaliasName,LName,AccountGroupID,Type,GroupName,Address,Phone,MobileNo,EmailAddress,PLID,CCIDS,StateID,CustomerCardID, AreaID,area,CurrentBalance" & ")" & "values(" & Val(mcnLocal.Item("LID")) & ",@LaliasName,@LName," & Val(mcnLocal.Item("AccountGroupID")) & ",@Type,@GroupName,@Address,@Phone, @MobileNo,@EmailAddress," & Val(mcnLocal.Item("PLID")) & ",@CCIDS," & Val(mcnLocal.Item("StateID")) & "," & Val(mcnLocal.Item("CustomerCardID")) & ", " & Val(mcnLocal.Item("AreaID")) & ",@Area," & Val(mcnLocal.Item("CurrentBalance")) & ")")
                     End If
                     mcnLocalUpdate.Execute("update tblMobileSyncStatus set status='Done' , syncStatus =0 where TableName='Accounts' and RefiD =  " & mcnLocal.Item("LID"))
                     mcnLocal.MoveNext()
@@ -553,7 +570,9 @@ Public Class clsUpload
                         If Val(mcnLocal.Item("invid") & "") = 0 Then
 
                         Else
-                            mcnWeb.Execute("insert into tblMobileOrder(Invdate,InvNo,SupplierName,SalesMan,Costcenter,Area,CategoryName,ManufacturerName,ItemName,Qty,Cancelled,TotalValue,TaxMode,GSTType,BillType,IBillAmt,Email,MobileNo,TaxAmt,TaxPer,LID,CustomerEntryDate,ROL,QOH,VchTypeID,VchType,ParentID,Processed,TableName) values ('" & Format(CDate(mcnLocal.Item("Invdate")), "dd-MMM-yyyy") & "','" & mcnLocal.Item("InvNo") & "','" & mcnLocal.Item("SupplierName").Replace("'", "''") & "','" & mcnLocal.Item("SalesMan").Replace("'", "''") & "','" & mcnLocal.Item("Costcenter").Replace("'", "''") & "','" & mcnLocal.Item("Area").Replace("'", "''") & "','" & mcnLocal.Item("CategoryName").Replace("'", "''") & "','" & mcnLocal.Item("ManufacturerName").Replace("'", "''") & "','" & mcnLocal.Item("ItemName").Replace("'", "''") & "'," & Val(mcnLocal.Item("Qty").Replace("'", "''")) & "," & Val(mcnLocal.Item("Cancelled")) & "," & Val(mcnLocal.Item("TotalValue")) & ",'" & mcnLocal.Item("TaxMode") & "','" & mcnLocal.Item("GSTType") & "','" & mcnLocal.Item("BillType") & "'," & Val(mcnLocal.Item("IBillAmt")) & ",'" & mcnLocal.Item("Email") & "','" & mcnLocal.Item("MobileNo") & "'," & Val(mcnLocal.Item("TaxAmt")) & "," & Val(mcnLocal.Item("TaxPer")) & "," & Val(mcnLocal.Item("LID")) & ",'" & Format(CDate(mcnLocal.Item("CustomerEntryDate")), "dd-MMM-yyyy") & "'," & Val(mcnLocal.Item("ROL")) & "," & Val(mcnLocal.Item("QOH")) & "," & Val(mcnLocal.Item("VchTypeID")) & ",'" & mcnLocal.Item("VchType") & "'," & Val(mcnLocal.Item("ParentID")) & "," & mcnLocal.Item("Processed") & "," & mcnLocal.Item("OrderTableName") & ")")
+                            mcnWeb.AddParam("@Processed", mcnLocal.Item("Processed"))
+                            mcnWeb.AddParam("@TableName", mcnLocal.Item("OrderTableName"))
+                            mcnWeb.Execute("insert into tblMobileOrder(Invdate,InvNo,SupplierName,SalesMan,Costcenter,Area,CategoryName,ManufacturerName,ItemName,Qty,Cancelled,TotalValue,TaxMode,GSTType,BillType,IBillAmt,Email,MobileNo,TaxAmt,TaxPer,LID,CustomerEntryDate,ROL,QOH,VchTypeID,VchType,ParentID,Processed,TableName) values ('" & Format(CDate(mcnLocal.Item("Invdate")), "dd-MMM-yyyy") & "','" & mcnLocal.Item("InvNo") & "','" & mcnLocal.Item("SupplierName").Replace("'", "''") & "','" & mcnLocal.Item("SalesMan").Replace("'", "''") & "','" & mcnLocal.Item("Costcenter").Replace("'", "''") & "','" & mcnLocal.Item("Area").Replace("'", "''") & "','" & mcnLocal.Item("CategoryName").Replace("'", "''") & "','" & mcnLocal.Item("ManufacturerName").Replace("'", "''") & "','" & mcnLocal.Item("ItemName").Replace("'", "''") & "'," & Val(mcnLocal.Item("Qty").Replace("'", "''")) & "," & Val(mcnLocal.Item("Cancelled")) & "," & Val(mcnLocal.Item("TotalValue")) & ",'" & mcnLocal.Item("TaxMode") & "','" & mcnLocal.Item("GSTType") & "','" & mcnLocal.Item("BillType") & "'," & Val(mcnLocal.Item("IBillAmt")) & ",'" & mcnLocal.Item("Email") & "','" & mcnLocal.Item("MobileNo") & "'," & Val(mcnLocal.Item("TaxAmt")) & "," & Val(mcnLocal.Item("TaxPer")) & "," & Val(mcnLocal.Item("LID")) & ",'" & Format(CDate(mcnLocal.Item("CustomerEntryDate")), "dd-MMM-yyyy") & "'," & Val(mcnLocal.Item("ROL")) & "," & Val(mcnLocal.Item("QOH")) & "," & Val(mcnLocal.Item("VchTypeID")) & ",'" & mcnLocal.Item("VchType") & "'," & Val(mcnLocal.Item("ParentID")) & ",@Processed,@TableName)")
                         End If
 
 
@@ -564,7 +583,9 @@ Public Class clsUpload
                         If Val(mcnLocal.Item("invid") & "") = 0 Then
 
                         Else
-                            mcnWeb.Execute("insert into tblMobileOrder(Invdate,InvNo,SupplierName,SalesMan,Costcenter,Area,CategoryName,ManufacturerName,ItemName,Qty,Cancelled,TotalValue,TaxMode,GSTType,BillType,IBillAmt,Email,MobileNo,TaxAmt,TaxPer,LID,CustomerEntryDate,ROL,QOH,VchTypeID,VchType,ParentID,Processed,TableName)values('" & Format(CDate(mcnLocal.Item("Invdate")), "dd-MMM-yyyy") & "','" & mcnLocal.Item("InvNo") & "','" & mcnLocal.Item("SupplierName").Replace("'", "''") & "','" & mcnLocal.Item("SalesMan").Replace("'", "''") & "','" & mcnLocal.Item("Costcenter").Replace("'", "''") & "','" & mcnLocal.Item("Area").Replace("'", "''") & "','" & mcnLocal.Item("CategoryName").Replace("'", "''") & "','" & mcnLocal.Item("ManufacturerName").Replace("'", "''") & "','" & mcnLocal.Item("ItemName").Replace("'", "''") & "'," & Val(mcnLocal.Item("Qty").Replace("'", "''")) & "," & Val(mcnLocal.Item("Cancelled")) & "," & Val(mcnLocal.Item("TotalValue")) & ",'" & mcnLocal.Item("TaxMode") & "','" & mcnLocal.Item("GSTType") & "','" & mcnLocal.Item("BillType") & "'," & Val(mcnLocal.Item("IBillAmt")) & ",'" & mcnLocal.Item("Email") & "','" & mcnLocal.Item("MobileNo") & "'," & Val(mcnLocal.Item("TaxAmt")) & "," & Val(mcnLocal.Item("TaxPer")) & "," & Val(mcnLocal.Item("LID")) & ",'" & Format(CDate(mcnLocal.Item("CustomerEntryDate")), "dd-MMM-yyyy") & "'," & Val(mcnLocal.Item("ROL")) & "," & Val(mcnLocal.Item("QOH")) & "," & Val(mcnLocal.Item("VchTypeID")) & ",'" & mcnLocal.Item("VchType") & "'," & Val(mcnLocal.Item("ParentID")) & "," & mcnLocal.Item("Processed") & "," & mcnLocal.Item("OrderTableName") & ")")
+                            mcnWeb.AddParam("@Processed", mcnLocal.Item("Processed"))
+                            mcnWeb.AddParam("@TableName", mcnLocal.Item("OrderTableName"))
+                            mcnWeb.Execute("insert into tblMobileOrder(Invdate,InvNo,SupplierName,SalesMan,Costcenter,Area,CategoryName,ManufacturerName,ItemName,Qty,Cancelled,TotalValue,TaxMode,GSTType,BillType,IBillAmt,Email,MobileNo,TaxAmt,TaxPer,LID,CustomerEntryDate,ROL,QOH,VchTypeID,VchType,ParentID,Processed,TableName)values('" & Format(CDate(mcnLocal.Item("Invdate")), "dd-MMM-yyyy") & "','" & mcnLocal.Item("InvNo") & "','" & mcnLocal.Item("SupplierName").Replace("'", "''") & "','" & mcnLocal.Item("SalesMan").Replace("'", "''") & "','" & mcnLocal.Item("Costcenter").Replace("'", "''") & "','" & mcnLocal.Item("Area").Replace("'", "''") & "','" & mcnLocal.Item("CategoryName").Replace("'", "''") & "','" & mcnLocal.Item("ManufacturerName").Replace("'", "''") & "','" & mcnLocal.Item("ItemName").Replace("'", "''") & "'," & Val(mcnLocal.Item("Qty").Replace("'", "''")) & "," & Val(mcnLocal.Item("Cancelled")) & "," & Val(mcnLocal.Item("TotalValue")) & ",'" & mcnLocal.Item("TaxMode") & "','" & mcnLocal.Item("GSTType") & "','" & mcnLocal.Item("BillType") & "'," & Val(mcnLocal.Item("IBillAmt")) & ",'" & mcnLocal.Item("Email") & "','" & mcnLocal.Item("MobileNo") & "'," & Val(mcnLocal.Item("TaxAmt")) & "," & Val(mcnLocal.Item("TaxPer")) & "," & Val(mcnLocal.Item("LID")) & ",'" & Format(CDate(mcnLocal.Item("CustomerEntryDate")), "dd-MMM-yyyy") & "'," & Val(mcnLocal.Item("ROL")) & "," & Val(mcnLocal.Item("QOH")) & "," & Val(mcnLocal.Item("VchTypeID")) & ",'" & mcnLocal.Item("VchType") & "'," & Val(mcnLocal.Item("ParentID")) & ",@Processed,@TableName)")
                         End If
 
 
@@ -642,7 +663,7 @@ Public Class clsUpload
             StartType = GetAppSettings("StartType", "Manual")
             Schedule = GetAppSettings("Schedule", "Evening")
             SyncType = GetAppSettings("SyncType", "True")
-            Vouchers = GetAppSettings("Vouchers", "Sales,")
+            Vouchers = GetAppSettings("Vouchers", "Sales")
             SyncStartDate = GetAppSettings("SyncStartDate", "01-Jan-1900")
             SyncEndDate = GetAppSettings("SyncEndDate", "01-Jan-1900")
             SyncStartTime = GetAppSettings("SyncStartTime", "11:00:00 AM")
@@ -666,7 +687,7 @@ Public Class clsUpload
                 mdgvStatus.Cells("colStatusLastUploadStatus").Value = "Trying evening schedule."
                 mdgvRow.Cells("colProgress").Value = Val(mdgvRow.Cells("colProgress").Value) & "; Trying evening schedule."
                 If mdgvStatus.Cells("colStatusLastUploaded").Value <> "" Then
-                    If CDate(Format(CDate(mdgvStatus.Cells("colStatusLastUploaded").Value), "dd/MMM/yyyy hh:mm:ss tt")) >= Format(Date.Now, "dd/MMM/yyyy hh:mm:ss tt") Then
+                    If CDate(Format(CDate(mdgvStatus.Cells("colStatusLastUploaded").Value), "dd/MMM/yyyy hh:mm:ss tt")) >= Format(Date.Now, "dd/MMM/yyyy") & " 04:00:00 PM" Then
                         mdgvRow.Cells("colProgress").Value = "0 % Completed; (Time mismatch for evening schedule)"
                         blnTimerInProgress = False
                         Exit Sub
@@ -762,6 +783,7 @@ Public Class clsUpload
             End If
 
         Catch ex As Exception
+            AddLog("Scheduled upload failed : " & ex.Message, True)
         End Try
 
         blnTimerInProgress = False
@@ -975,7 +997,7 @@ L0:
             StartType = GetAppSettings("StartType", "Manual")
             Schedule = GetAppSettings("Schedule", "Evening")
             SyncType = GetAppSettings("SyncType", "True")
-            Vouchers = GetAppSettings("Vouchers", "Sales,")
+            Vouchers = GetAppSettings("Vouchers", "Sales")
             SyncStartDate = GetAppSettings("SyncStartDate", "01-Jan-1900")
             SyncEndDate = GetAppSettings("SyncEndDate", "01-Jan-1900")
             SyncStartTime = GetAppSettings("SyncStartTime", "11:00:00 AM")

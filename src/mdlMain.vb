@@ -31,7 +31,7 @@ Module mdlMain
     ''' </summary>
     Public Function OpenConnection(ByRef con As SqlConnection, connectionstring As String) As Boolean
         Try
-            If (con.State <> ConnectionState.Open) Then
+            If (con.State = ConnectionState.Open) Then
                 con.Close()
             End If
             con = New SqlConnection(connectionstring)
@@ -39,7 +39,11 @@ Module mdlMain
 
             Return True
         Catch ex As Exception
-            Dim n As New NotifyIcon
+            ' A NotifyIcon shows a balloon only with an icon and while visible; it is disposed
+            ' when the balloon closes.
+            Dim n As New NotifyIcon With {.Icon = SystemIcons.Error, .Visible = True}
+            AddHandler n.BalloonTipClosed, Sub() n.Dispose()
+            AddHandler n.BalloonTipClicked, Sub() n.Dispose()
             n.ShowBalloonTip(3000, "NorreLor", ex.Message, ToolTipIcon.Error)
             Return False
         End Try
@@ -218,6 +222,7 @@ Module mdlMain
             fs.Dispose()
             Return True
         Catch ex As Exception
+            If objStreamWriter IsNot Nothing Then objStreamWriter.Close()
             Return False
         End Try
     End Function

@@ -14,9 +14,10 @@ Public Class sqlControl
     Private mShowExceptionAutomatically As Boolean
     Private mThrowMessageOnNoRecordsAffected As Boolean
     ''' <summary>
-    ''' Shows every error balloon for this instance.
+    ''' Shows every error balloon for this instance. A NotifyIcon without an icon shows none, so
+    ''' clsUpload hands in the tray icon.
     ''' </summary>
-    Private n As New NotifyIcon
+    Friend n As New NotifyIcon
     Dim cmd As SqlCommand
     ''' <summary>
     ''' Bound to sqlDT by Open. Filter and Find(property, value) work on this view, not on
@@ -112,7 +113,7 @@ Public Class sqlControl
     End Sub
     ''' <summary>
     ''' True starts a transaction on this connection and stores it in the module-wide
-    ''' Transaction, so later Open and Execute calls on any instance use it. False rolls back.
+    ''' Transaction, so later Open and Execute calls on this connection use it. False rolls back.
     ''' </summary>
     Public Property BeginTrans As Boolean
         Get
@@ -217,13 +218,15 @@ Public Class sqlControl
         cmd = New SqlCommand
         cmd.Connection = cn
         Dim blnCommit As Boolean = False
-        ' With no shared transaction, Open starts one and commits or rolls it back itself.
-        ' Otherwise it joins the caller's transaction and leaves ending it to the caller.
-        If Transaction Is Nothing Then
+        ' With no shared transaction open on this connection (none, one already ended, or one on
+        ' another connection), Open starts its own and commits or rolls it back itself. Otherwise
+        ' it joins the caller's transaction and leaves ending it to the caller.
+        Dim tr As SqlTransaction = Transaction
+        If tr Is Nothing OrElse tr.Connection IsNot cn Then
             blnCommit = True
-            Transaction = cn.BeginTransaction()
+            tr = cn.BeginTransaction()
         End If
-        cmd.Transaction = Transaction
+        cmd.Transaction = tr
 
         cmd.CommandText = Query
         ' The timeout is in seconds; Execute allows 200.
@@ -272,7 +275,7 @@ Public Class sqlControl
             If blnCommit = True Then
                 ' Cleared so the commit below is skipped after a rollback.
                 blnCommit = False
-                Transaction.Rollback()
+                tr.Rollback()
 
             End If
             Try
@@ -287,7 +290,7 @@ Public Class sqlControl
         End Try
         If blnCommit = True Then
             blnCommit = False
-            Transaction.Commit()
+            tr.Commit()
         End If
     End Sub
 
@@ -341,8 +344,9 @@ Public Class sqlControl
 
     End Sub
     ''' <summary>
-    ''' Runs a non-query inside the shared Transaction when one exists, otherwise on its own,
-    ''' and never commits or rolls back. RecordCount is the number of rows affected.
+    ''' Runs a non-query inside the shared Transaction when one is open on this connection,
+    ''' otherwise on its own, and never commits or rolls back. RecordCount is the number of rows
+    ''' affected.
     ''' ExecuteNonQuery gives -1 for statements other than INSERT, UPDATE and DELETE, which
     ''' ThrowMessageOnNoRecordsAffected also treats as failure.
     ''' </summary>
@@ -356,7 +360,8 @@ Public Class sqlControl
         End If
         cmd = New SqlCommand
         cmd.Connection = cn
-        cmd.Transaction = Transaction
+        Dim tr As SqlTransaction = Transaction
+        If tr IsNot Nothing AndAlso tr.Connection Is cn Then cmd.Transaction = tr
 
         cmd.CommandText = Query
         cmd.CommandTimeout = 200
@@ -531,12 +536,12 @@ Public Class sqlControl
 
                 End If
                 If blnLastOccurance = True Then
-                    If Value.ToString = sqlDT.Rows(i).Item(ColumnName) Then
+                    If Value.ToString = sqlDT.Rows(i).Item(ColumnName).ToString Then
                         RowIndexValue = i
                     End If
                 End If
                 If OccuranceCounter <> OccuranceIndex Then
-                    If Value.ToString = sqlDT.Rows(i).Item(ColumnName) Then
+                    If Value.ToString = sqlDT.Rows(i).Item(ColumnName).ToString Then
                         OccuranceCounter = OccuranceCounter + 1
                         If OccuranceCounter = OccuranceIndex Then
                             RowIndexValue = i

@@ -34,6 +34,7 @@ Friend Class TdsSession
                     Case &H12 : Send(PreLoginResponse())
                     Case &H10 : Login(message)
                     Case &H1 : Batch(message)
+                    Case &H3 : Rpc(message)
                     Case &HE : TransactionRequest(message)
                     Case Else : Send(Failure("Request type " & type & " is not supported."))
                 End Select
@@ -136,9 +137,45 @@ Friend Class TdsSession
         Send(reply)
     End Sub
 
-    Private Sub Execute(w As BinaryWriter, sql As String)
+    ''' <summary>
+    ''' Runs sp_executesql, as SqlClient sends a command with parameters: the statement, the
+    ''' declaration of its parameters, then each parameter by name, all as nvarchar.
+    ''' </summary>
+    Private Sub Rpc(message As Byte())
+        Dim reply As Byte()
+        Try
+            Dim reader As New BinaryReader(New MemoryStream(message))
+            reader.ReadBytes(reader.ReadInt32() - 4)
+            Dim nameLength As UShort = reader.ReadUInt16()
+            Dim procedure As String = If(nameLength = UShort.MaxValue, CStr(reader.ReadUInt16()), Encoding.Unicode.GetString(reader.ReadBytes(nameLength * 2)))
+            If procedure <> "10" AndAlso Not procedure.Equals("sp_executesql", StringComparison.OrdinalIgnoreCase) Then Throw New NotSupportedException("Procedure " & procedure & " is not supported.")
+            reader.ReadUInt16()
+            Dim parameters As New List(Of KeyValuePair(Of String, Object))
+            While reader.BaseStream.Position < reader.BaseStream.Length
+                Dim name As String = Encoding.Unicode.GetString(reader.ReadBytes(reader.ReadByte() * 2))
+                reader.ReadByte()
+                Dim type As Byte = reader.ReadByte()
+                If type <> &HE7 Then Throw New NotSupportedException("Parameter type " & type & " is not supported.")
+                reader.ReadUInt16()
+                reader.ReadBytes(Collation.Length)
+                Dim length As UShort = reader.ReadUInt16()
+                parameters.Add(New KeyValuePair(Of String, Object)(name, If(length = UShort.MaxValue, DBNull.Value, CObj(Encoding.Unicode.GetString(reader.ReadBytes(length))))))
+            End While
+            reply = Token(Sub(w) Execute(w, TSql.ToSqlite(CStr(parameters(0).Value)), parameters.Skip(2)))
+        Catch ex As Exception
+            reply = Failure(ex.Message)
+        End Try
+        Send(reply)
+    End Sub
+
+    Private Sub Execute(w As BinaryWriter, sql As String, Optional parameters As IEnumerable(Of KeyValuePair(Of String, Object)) = Nothing)
         Using command As SqliteCommand = mDatabase.CreateCommand()
             command.CommandText = sql
+            If parameters IsNot Nothing Then
+                For Each parameter In parameters
+                    command.Parameters.AddWithValue(parameter.Key, parameter.Value)
+                Next
+            End If
             Using reader As SqliteDataReader = command.ExecuteReader()
                 Do
                     If reader.FieldCount > 0 Then

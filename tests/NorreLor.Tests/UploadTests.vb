@@ -80,7 +80,7 @@ Public Class UploadTests
     <Fact>
     Public Sub StockIsUpdatedWhenPresentElseInserted()
         Using db As New Databases
-            db.Local("insert into tblMSStock(ItemID, ItemCode, ItemName, CCID, TotalQty) values (1, 'I1', 'Tea', 1, 5)")
+            db.Local("insert into tblMSStock(ItemID, ItemCode, ItemName, CCID, TotalQty) values (1, 'I1', 'Baker''s Tea', 1, 5)")
             db.Changed("Stock", itemId:=1)
             Upload(db, "Vouchers@@@Stock,")
             db.Local("update tblMSStock set TotalQty = 8")
@@ -88,8 +88,9 @@ Public Class UploadTests
             db.Changed("Stock", itemId:=1)
             db.Changed("Stock", itemId:=2)
             Upload(db, "Vouchers@@@Stock,")
-            Dim stock = db.Web("select ItemId, TotalQty from tblStock order by ItemId")
+            Dim stock = db.Web("select ItemId, ItemName, TotalQty from tblStock order by ItemId")
             Assert.Equal(2, stock.Rows.Count)
+            Assert.Equal("Baker's Tea", stock.Rows(0)("ItemName"))
             Assert.Equal(8.0, CDbl(stock.Rows(0)("TotalQty")))
             Assert.Equal(4.0, CDbl(stock.Rows(1)("TotalQty")))
         End Using
@@ -136,12 +137,13 @@ Public Class UploadTests
     <Fact>
     Public Sub UserPasswordsInBothFormats()
         Using db As New Databases
-            db.Local("insert into tblUserMaster(UserID, UserName, PWD, GroupID, Status) values (1, 'admin', 'admin', 1, 1), (2, 'ravi', '" & NorreLorPassword("secret") & "', 2, 1)")
+            db.Local("insert into tblUserMaster(UserID, UserName, PWD, GroupID, Status) values (1, 'admin', 'admin', 1, 1), (2, 'D''Souza', '" & NorreLorPassword("it's secret") & "', 2, 1)")
             db.Changed("User")
             Upload(db, "Vouchers@@@User,")
             Dim users = db.Web("select UserName, Password from tblUserMaster order by UserID")
             Assert.Equal("admin", users.Rows(0)("Password"))
-            Assert.Equal("secret", users.Rows(1)("Password"))
+            Assert.Equal("D'Souza", users.Rows(1)("UserName"))
+            Assert.Equal("it's secret", users.Rows(1)("Password"))
 
             db.Local("update tblMobileSyncStatus set TableName = 'RestaurantUpload' where TableName = 'NorreLor'")
             db.Local("update tblUserMaster set PWD = '6566' where UserID = 2")
@@ -171,22 +173,39 @@ Public Class UploadTests
         Using db As New Databases
             db.Local("insert into tblMSStockJournal(InvID, VchTypeID, Invdate, InvNo, SupplierName, ItemName, Qty, CustomerEntryDate) values (5, 3, '2026-12-01', 'J5', 'Store', 'Tea', 2, '2026-11-01')")
             db.Changed("StockJournal", 5, 3, "1Insert")
-            db.Local("insert into tblMSOrder(InvID, VchTypeID, Invdate, InvNo, SupplierName, ItemName, Qty, CustomerEntryDate, Processed, OrderTableName) values (6, 4, '2026-12-01', 'O6', 'Guest', 'Tea', 1, '2026-11-01', 0, 12)")
+            db.Local("insert into tblMSOrder(InvID, VchTypeID, Invdate, InvNo, SupplierName, ItemName, Qty, CustomerEntryDate, OrderTableName) values (6, 4, '2026-12-01', 'O6', 'Guest', 'Tea', 1, '2026-11-01', 'Table 1')")
             db.Changed("Order", 6, 4, "1Insert")
-            db.Local("insert into tblLedger(LID, LAliasName, LName, ActiveStatus, CurrentBalance) values (9, 'C9', 'Customer Nine', 1, 250)")
+            db.Local("insert into tblLedger(LID, LAliasName, LName, ActiveStatus, CurrentBalance) values (9, 'C9', 'Customer''s Nine', 1, 250)")
             db.Changed("Accounts", 9)
             db.Local("insert into tblMSAnalysis(Invdate, VchType, Cash, Credit, Mixed, TotalInv) values ('2026-12-01', 'Sales', 100, 50, 0, 3)")
             db.Local("insert into tblMSUserActivity(UserName, [date], [Delete], [Insert], [Update], [Cancel], [Print]) values ('ravi', '2026-12-01', 1, 5, 2, 0, 3)")
             Upload(db, "Vouchers@@@DeliveryNote/ReceiptNote/Other Stock,Orders,Accounts,Analysis,DaySummary,UserActivities,")
             Assert.Equal("J5", db.Web("select InvNo from tblMobileStockJournal").Rows(0)(0))
-            Assert.Equal("O6", db.Web("select InvNo from tblMobileOrder").Rows(0)(0))
-            Assert.Equal("Customer Nine", db.Web("select LedgerName from tblLedger where LID = 9").Rows(0)(0))
+            Assert.Equal("Table 1", db.Web("select TableName from tblMobileOrder where InvNo = 'O6'").Rows(0)(0))
+            Assert.Equal("Customer's Nine", db.Web("select LedgerName from tblLedger where LID = 9").Rows(0)(0))
             Assert.Equal(1, db.Web("select Invdate from tblAnalysis").Rows.Count)
             Assert.Equal("100", db.Web("select Amount from vwDaySummary where MOP = 'Cash'").Rows(0)(0).ToString().Split("."c)(0))
             Assert.Equal("5", db.Web("select new from tblUserLog where UserName = 'ravi'").Rows(0)(0).ToString())
             For Each section In {"StockJournal", "Order", "Accounts"}
                 Assert.Equal({"Done"}, Status(db, section))
             Next
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ATransactionOnOneConnectionLeavesAnotherAlone()
+        Using db As New Databases
+            Dim web As New sqlControl("Data Source=127.0.0.1," & db.Server.Port & ";Initial Catalog=" & db.WebDatabase & ";User ID=sa;Password=x")
+            Dim local As New sqlControl("Data Source=127.0.0.1," & db.Server.Port & ";Initial Catalog=" & db.Company & ";User ID=sa;Password=x")
+            web.BeginTrans = True
+            local.Open("select TableName from tblMobileSyncStatus")
+            Assert.Equal("", local.Exception)
+            Assert.Equal("NorreLor", local("TableName"))
+            local.Execute("update tblMobileSyncStatus set Status = 'Done'")
+            Assert.Equal("", local.Exception)
+            Assert.Equal(1, local.RecordCount)
+            web.CommitTrans = True
+            web.Close()
         End Using
     End Sub
 
