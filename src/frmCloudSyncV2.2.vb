@@ -21,9 +21,10 @@ Partial Public Class frmCloudSyncV2
     End Sub
 
     Private Sub frmCloudSyncV2_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
-        ' Unless blnCloseApp is set, closing the window is cancelled and the form is only hidden,
-        ' so the app keeps running and syncing in the background.
-        If Not blnCloseApp Then e.Cancel = True
+        ' Unless blnCloseApp is set or Windows is shutting down or logging off, closing the window
+        ' is cancelled and the form is only hidden, so the app keeps running and syncing in the
+        ' background.
+        If Not blnCloseApp And e.CloseReason <> CloseReason.WindowsShutDown Then e.Cancel = True
         Me.Hide()
     End Sub
 
@@ -67,7 +68,7 @@ Partial Public Class frmCloudSyncV2
 
     Private Sub frmCloudSyncV2_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
-        ' Any exception in this block is swallowed. A failure part-way through leaves every later
+        ' Any exception in this block is logged. A failure part-way through leaves every later
         ' control at the defaults set above it.
         Try
 
@@ -79,7 +80,7 @@ Partial Public Class frmCloudSyncV2
                 clstTransactions.SetSelected(i, False)
             Next
 
-            ' The first item is always checked, whatever the saved Vouchers list holds. An empty
+            ' The first item is checked until the saved Vouchers list below decides it. An empty
             ' list throws here, and that skips all saved settings below.
             clstTransactions.SetItemChecked(0, True) 'set first type to check
 
@@ -147,6 +148,7 @@ Partial Public Class frmCloudSyncV2
             ' Each entry must match a list item's text exactly. A space after a comma or a case
             ' difference means that item is not checked.
             transArr = Split(strSyncType, ",")
+            clstTransactions.SetItemChecked(0, False)
             For i = 0 To transArr.GetUpperBound(0)
 
                 For j As Integer = 0 To clstTransactions.Items.Count - 1
@@ -218,7 +220,7 @@ Partial Public Class frmCloudSyncV2
 
 
         Catch ex As Exception
-
+            AddLog("Could not load saved settings : " & ex.Message, True)
         End Try
 
         Try
@@ -267,13 +269,13 @@ Partial Public Class frmCloudSyncV2
         End Try
 
         Try
-            Me.Font = New Font("Segue UI", Convert.ToSingle(13), FontStyle.Regular)
+            Me.Font = New Font("Segoe UI", Convert.ToSingle(13), FontStyle.Regular)
 
             Windows.Forms.Control.CheckForIllegalCrossThreadCalls = False
             blnStartSync = SetConnection()
             ManageServices()
         Catch ex As Exception
-
+            AddLog("Could not start services : " & ex.Message, True)
         End Try
     End Sub
 

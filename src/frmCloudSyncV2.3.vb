@@ -223,7 +223,7 @@ Partial Public Class frmCloudSyncV2
                             ' The cell uses the Webdings style, so this text is drawn as a glyph
                             ' rather than a digit.
                             dgrCompanyRow(i).Cells("colStart").Value = "4"
-                            dgvUpload.Rows(i).Cells("colStart").Style = btnColumn
+                            dgrCompanyRow(i).Cells("colStart").Style = btnColumn
 
                             dgvStatus.Rows.Add()
                             dgrStatusRow(i) = dgvStatus.Rows(dgvStatus.RowCount - 1)

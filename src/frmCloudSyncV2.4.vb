@@ -38,10 +38,9 @@ Partial Public Class frmCloudSyncV2
                             Dim strInterval As String = UpDownHours.Value * 60 * 60
                             clsUploads(intCount) = New clsUpload(dgrCompanyRow(intCount).Cells("colCompany").Value, dgrCompanyRow(intCount).Cells("colWebDB").Value, dgrCompanyRow(intCount).Cells("colServer").Value, dgrCompanyRow(intCount).Cells("colWebServer").Value, Me.nicCloudConsole, Val(strInterval), dgrCompanyRow(intCount), dgrStatusRow(intCount))
                             UploadThreads(intCount) = New Thread(AddressOf clsUploads(intCount).StartUpload)
+                            ' StartUpload connects on its own thread, so the window stays free and
+                            ' a Stop can reach the worker while it connects.
                             UploadThreads(intCount).Start()
-                            ' Join blocks this thread until StartUpload returns, so the row is
-                            ' marked Running only after that call has finished.
-                            UploadThreads(intCount).Join()
                             dgrCompanyRow(intCount).Cells("colStatus").Value = "Running"
                         End If
 
@@ -90,7 +89,9 @@ Partial Public Class frmCloudSyncV2
         objProcess.StartInfo.UseShellExecute = True
         objProcess.StartInfo.Verb = "runas"
 
-        My.Computer.Registry.CurrentUser.OpenSubKey("SOFTWARE\Microsoft\Windows\CurrentVersion\Run", True).SetValue(Application.ProductName, Application.ExecutablePath)
+        Using objRunKey = My.Computer.Registry.CurrentUser.OpenSubKey("SOFTWARE\Microsoft\Windows\CurrentVersion\Run", True)
+            objRunKey.SetValue(Application.ProductName, Application.ExecutablePath)
+        End Using
 
     End Sub
 
@@ -138,7 +139,7 @@ Partial Public Class frmCloudSyncV2
                 Me.TabControl1.TabPages("tpgSettings").Focus()
             End If
         Catch ex As Exception
-            Dim nicClour As New NotifyIcon
+            Dim nicClour As NotifyIcon = nicCloudConsole
             nicClour.ShowBalloonTip(3000, "NorreLor", ex.Message, ToolTipIcon.Error)
             Exit Sub
         End Try
@@ -285,10 +286,11 @@ Partial Public Class frmCloudSyncV2
 
             Me.tabPage1.Visible = True
         Catch ex As Exception
-            ' Any error ends the method without a message. Settings saved before the failure stay
+            ' Any error ends the method with a log entry. Settings saved before the failure stay
             ' saved.
             Dim strError As String
             strError = ex.Message
+            AddLog("Could not apply settings : " & strError, True)
         End Try
 
     End Sub
@@ -356,9 +358,8 @@ Partial Public Class frmCloudSyncV2
                 ' "Connection^^^company^^^server^^^webDB^^^webServer". The value repeats those
                 ' four fields, then adds status at index 4, last-uploaded at 5 and last upload
                 ' status at 6. For example, "A^^^S^^^W^^^WS^^^Stop" splits into five fields, with
-                ' index 4 being "Stop". This reads dgrCompanyRow, which only ManageServices fills.
-                ' If that slot is still empty, the exception is caught and nothing is saved,
-                ' though the grid already shows Stop.
+                ' index 4 being "Stop". The row slot is filled here, as ManageServices fills it.
+                dgrCompanyRow(dgvUpload.CurrentCell.RowIndex) = dgvUpload.Rows(dgvUpload.CurrentCell.RowIndex)
                 If UpdateAppSettings("Connection" & "^^^" & dgrCompanyRow(dgvUpload.CurrentCell.RowIndex).Cells("colCompany").Value & "^^^" & dgrCompanyRow(dgvUpload.CurrentCell.RowIndex).Cells("colServer").Value & "^^^" & dgrCompanyRow(dgvUpload.CurrentCell.RowIndex).Cells("colWebDB").Value & "^^^" & dgrCompanyRow(dgvUpload.CurrentCell.RowIndex).Cells("colWebServer").Value, dgrCompanyRow(dgvUpload.CurrentCell.RowIndex).Cells("colCompany").Value & "^^^" & dgrCompanyRow(dgvUpload.CurrentCell.RowIndex).Cells("colServer").Value & "^^^" & dgrCompanyRow(dgvUpload.CurrentCell.RowIndex).Cells("colWebDB").Value & "^^^" & dgrCompanyRow(dgvUpload.CurrentCell.RowIndex).Cells("colWebServer").Value & "^^^" & "Stop") = False Then
                     If InsertAppSettings("Connection" & "^^^" & dgrCompanyRow(dgvUpload.CurrentCell.RowIndex).Cells("colCompany").Value & "^^^" & dgrCompanyRow(dgvUpload.CurrentCell.RowIndex).Cells("colServer").Value & "^^^" & dgrCompanyRow(dgvUpload.CurrentCell.RowIndex).Cells("colWebDB").Value & "^^^" & dgrCompanyRow(dgvUpload.CurrentCell.RowIndex).Cells("colWebServer").Value, dgrCompanyRow(dgvUpload.CurrentCell.RowIndex).Cells("colCompany").Value & "^^^" & dgrCompanyRow(dgvUpload.CurrentCell.RowIndex).Cells("colServer").Value & "^^^" & dgrCompanyRow(dgvUpload.CurrentCell.RowIndex).Cells("colWebDB").Value & "^^^" & dgrCompanyRow(dgvUpload.CurrentCell.RowIndex).Cells("colWebServer").Value & "^^^" & "Stop") = False Then
                         AddLog("Stop Sync : Could not stop upload for " & dgrCompanyRow(dgvUpload.CurrentCell.RowIndex).Cells("colCompany").Value, True)
@@ -381,19 +382,14 @@ Partial Public Class frmCloudSyncV2
                         ' Saves Running along with the last-uploaded time and last status taken
                         ' from the matching dgvStatus row, then reads the value back to refresh
                         ' the grid.
-                        UpdateAppSettings("Connection" & "^^^" & dgvUpload("colCompany", dgvUpload.CurrentCell.RowIndex).Value.ToString() & "^^^" & dgvUpload("colServer", dgvUpload.CurrentCell.RowIndex).Value.ToString() & "^^^" & dgvUpload("colWebDB", dgvUpload.CurrentCell.RowIndex).Value.ToString() & "^^^" & dgvUpload("colWebServer", dgvUpload.CurrentCell.RowIndex).Value.ToString(), dgvUpload("colCompany", dgvUpload.CurrentCell.RowIndex).Value.ToString() & "^^^" & dgvUpload("colServer", dgvUpload.CurrentCell.RowIndex).Value.ToString() & "^^^" & dgvUpload("colWebDB", dgvUpload.CurrentCell.RowIndex).Value.ToString() & "^^^" & dgvUpload("colWebServer", dgvUpload.CurrentCell.RowIndex).Value.ToString() & "^^^" & "Running" & "^^^" & dgvStatus("colStatusLastUploaded", dgvUpload.CurrentCell.RowIndex).Value.ToString() & "^^^" & dgvStatus("colStatusLastUploadStatus", dgvUpload.CurrentCell.RowIndex).Value.ToString())
+                        UpdateAppSettings("Connection" & "^^^" & dgvUpload("colCompany", dgvUpload.CurrentCell.RowIndex).Value.ToString() & "^^^" & dgvUpload("colServer", dgvUpload.CurrentCell.RowIndex).Value.ToString() & "^^^" & dgvUpload("colWebDB", dgvUpload.CurrentCell.RowIndex).Value.ToString() & "^^^" & dgvUpload("colWebServer", dgvUpload.CurrentCell.RowIndex).Value.ToString(), dgvUpload("colCompany", dgvUpload.CurrentCell.RowIndex).Value.ToString() & "^^^" & dgvUpload("colServer", dgvUpload.CurrentCell.RowIndex).Value.ToString() & "^^^" & dgvUpload("colWebDB", dgvUpload.CurrentCell.RowIndex).Value.ToString() & "^^^" & dgvUpload("colWebServer", dgvUpload.CurrentCell.RowIndex).Value.ToString() & "^^^" & "Running" & "^^^" & dgvStatus("colStatusLastUploaded", dgvUpload.CurrentCell.RowIndex).Value & "^^^" & dgvStatus("colStatusLastUploadStatus", dgvUpload.CurrentCell.RowIndex).Value)
                         Dim strStatus As String = GetAppSettings("Connection" & "^^^" & dgvUpload("colCompany", dgvUpload.CurrentCell.RowIndex).Value.ToString() & "^^^" & dgvUpload("colServer", dgvUpload.CurrentCell.RowIndex).Value.ToString() & "^^^" & dgvUpload("colWebDB", dgvUpload.CurrentCell.RowIndex).Value.ToString() & "^^^" & dgvUpload("colWebServer", dgvUpload.CurrentCell.RowIndex).Value.ToString(), "")
                         If strStatus <> "" Then
-                            strStatus = strStatus.Split(New String() {"^^^"}, StringSplitOptions.None)(4)
-
                             ' A stored "Running" is shown as "Start" so the next ManageServices
                             ' pass launches a worker for the row.
-                            dgvUpload("colStatus", Me.dgvUpload.CurrentCell.RowIndex).Value = IIf(strStatus = "Running", "Start", strStatus)
-
                             If strStatus.Split(New String() {"^^^"}, StringSplitOptions.None).GetUpperBound(0) < 4 Then
                             Else
-                                strStatus = strStatus.Split(New String() {"^^^"}, StringSplitOptions.None)(4)
-                                dgvUpload("colStatus", Me.dgvUpload.CurrentCell.RowIndex).Value = IIf(strStatus = "Running", "Start", strStatus)
+                                dgvUpload("colStatus", Me.dgvUpload.CurrentCell.RowIndex).Value = IIf(strStatus.Split(New String() {"^^^"}, StringSplitOptions.None)(4) = "Running", "Start", strStatus.Split(New String() {"^^^"}, StringSplitOptions.None)(4))
                             End If
 
                             If strStatus.Split(New String() {"^^^"}, StringSplitOptions.None).GetUpperBound(0) < 5 Then
@@ -427,8 +423,7 @@ Partial Public Class frmCloudSyncV2
                         ' status cell stays as it is.
                         If strStatus.Split(New String() {"^^^"}, StringSplitOptions.None).GetUpperBound(0) < 4 Then
                         Else
-                            strStatus = strStatus.Split(New String() {"^^^"}, StringSplitOptions.None)(4)
-                            dgvUpload("colStatus", Me.dgvUpload.CurrentCell.RowIndex).Value = strStatus
+                            dgvUpload("colStatus", Me.dgvUpload.CurrentCell.RowIndex).Value = strStatus.Split(New String() {"^^^"}, StringSplitOptions.None)(4)
                         End If
 
                         If strStatus.Split(New String() {"^^^"}, StringSplitOptions.None).GetUpperBound(0) < 5 Then

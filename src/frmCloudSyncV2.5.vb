@@ -3,12 +3,11 @@ Partial Public Class frmCloudSyncV2
 
     ''' <summary>
     ''' Moves the wizard by tabNo steps (+1 for Next, -1 for Previous) and shows the page for
-    ''' the new step. A result below 0 or above 4 wraps to step 1. A result of 0 is kept and
-    ''' matches no case, so all pages stay hidden.
+    ''' the new step. A result below 1 or above 4 wraps to step 1.
     ''' </summary>
     Private Sub ManageTab(tabNo As Integer)
         currenttab = currenttab + tabNo
-        If currenttab < 0 Then
+        If currenttab < 1 Then
             currenttab = 1
         End If
         If currenttab > 4 Then
@@ -45,10 +44,11 @@ Partial Public Class frmCloudSyncV2
     End Sub
 
     ''' <summary>
-    ''' Every resize shows page 1 again but leaves currenttab unchanged. All pages get the same
+    ''' Every resize shows page 1 again and sets currenttab back to it. All pages get the same
     ''' 700x280 box at the top-left, so they overlay each other.
     ''' </summary>
     Private Sub frmCloudSyncV2_Resize(sender As Object, e As System.EventArgs) Handles Me.Resize
+        currenttab = 1
         tabPage1.Visible = True
         tabPage2.Visible = False
         tabPage2.Visible = False

@@ -37,6 +37,22 @@ Public Class AutomaticSyncTests
     End Sub
 
     <Fact>
+    Public Sub AWorkerConnectingToAServerThatDoesNotAnswerLeavesTheWindowFree()
+        Using db As New Databases
+            db.Server.Stop()
+            ' Tomorrow's start date: the first scheduled check uploads nothing.
+            Prepare({db.CredentialsLine}, AutomaticSettings().Select(Function(s) If(s.StartsWith("SyncStartDate"), "SyncStartDate@@@" & Format(Date.Today.AddDays(1), "dd-MMM-yyyy"), s)).ToArray())
+            Dim clock = Diagnostics.Stopwatch.StartNew()
+            Using form = OpenWindow()
+                Assert.InRange(clock.Elapsed.TotalSeconds, 0, 5)
+                Assert.Equal("Running", form.dgvUpload("colStatus", 0).Value)
+                ClickOn(form.btnStopAllSync)
+                Assert.Equal("Stop", form.dgvUpload("colStatus", 0).Value)
+            End Using
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub StopSynchStopsEveryWorker()
         Using db As New Databases
             Prepare({db.CredentialsLine}, AutomaticSettings())

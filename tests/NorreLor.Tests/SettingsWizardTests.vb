@@ -8,9 +8,16 @@ Public Class SettingsWizardTests
             ClickOn(form.btnSettings)
             Assert.Same(form.tpgSettings, form.TabControl1.SelectedTab)
             Assert.True(form.tabPage1.Visible)
+            ClickOn(form.btnPrevious)
+            Assert.True(form.tabPage1.Visible)
             ClickOn(form.btnNext)
             Assert.True(form.tabPage2.Visible)
             Assert.False(form.tabPage1.Visible)
+            ' A resize shows step 1 again, and Next goes on from there.
+            form.Width += 10
+            Assert.True(form.tabPage1.Visible)
+            ClickOn(form.btnNext)
+            Assert.True(form.tabPage2.Visible)
             form.optBAckupinterval.Checked = True
             ClickOn(form.btnNext)
             Assert.True(form.tabpage3.Visible)

@@ -11,7 +11,17 @@ Public Class StartTests
             Assert.Equal("WebB", form.dgvStatus("colStatusWebDB", 1).Value)
             Assert.Contains("Connection^^^CompA^^^srvA^^^WebA^^^webSrvA@@@CompA^^^srvA^^^WebA^^^webSrvA^^^Idle", Settings())
             Assert.Contains("Connection^^^CompB^^^srvB^^^WebB^^^webSrvB@@@CompB^^^srvB^^^WebB^^^webSrvB^^^Idle", Settings())
-            Assert.Equal(Application.ExecutablePath, run.GetValue("NorreLor"))
+            Assert.Equal(Application.ExecutablePath, Microsoft.Win32.Registry.CurrentUser.OpenSubKey("SOFTWARE\Microsoft\Windows\CurrentVersion\Run").GetValue("NorreLor"))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub LineWithAnEmptyFieldGetsNoRow()
+        Prepare({"CompA^^^^^^webSrvA^^^WebA", "CompB^^^srvB^^^webSrvB^^^WebB"})
+        Using form = OpenWindow()
+            Assert.Equal(1, form.dgvUpload.RowCount)
+            Assert.Equal(1, form.dgvStatus.RowCount)
+            Assert.Equal("CompB", form.dgvStatus("colStatusCompany", 0).Value)
         End Using
     End Sub
 

@@ -9,6 +9,10 @@ Public Class WindowTests
             form.Show()
             ClickOn(form.Button6)
             Assert.False(form.Visible)
+            ' Logging off or shutting down Windows closes it.
+            Dim shutdown As New FormClosingEventArgs(CloseReason.WindowsShutDown, False)
+            GetType(Form).GetMethod("OnFormClosing", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(form, New Object() {shutdown})
+            Assert.False(shutdown.Cancel)
         End Using
     End Sub
 
