@@ -75,11 +75,7 @@ Public Class clsUpload
                 strError = strError & mstrWebServer & " : Connection could not be established ; "
             End If
 
-            If strError = "" Then
-                Return strError
-            Else
-                Return strError
-            End If
+            Return strError
         Catch ex As Exception
             AddLog("Unable to establish connection " & mstrWebServer & " to Company : " & mstrWebDB, True)
             mNotiIcon.ShowBalloonTip(3000, "NorreLor", "Unable to establish connection " & mstrWebServer & " to Company : " & mstrWebDB, ToolTipIcon.Error)
