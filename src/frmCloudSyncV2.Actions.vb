@@ -35,8 +35,7 @@ Partial Public Class frmCloudSyncV2
                         If dgrCompanyRow(intCount).Cells("colStatus").Value = "Start" Then
                             ' The interval is in seconds: hours × 3600. For example, 2 hours gives
                             ' 7200.
-                            Dim strInterval As String = UpDownHours.Value * 60 * 60
-                            clsUploads(intCount) = New clsUpload(dgrCompanyRow(intCount).Cells("colCompany").Value, dgrCompanyRow(intCount).Cells("colWebDB").Value, dgrCompanyRow(intCount).Cells("colServer").Value, dgrCompanyRow(intCount).Cells("colWebServer").Value, Me.nicCloudConsole, Val(strInterval), dgrCompanyRow(intCount), dgrStatusRow(intCount))
+                            clsUploads(intCount) = New clsUpload(dgrCompanyRow(intCount).Cells("colCompany").Value, dgrCompanyRow(intCount).Cells("colWebDB").Value, dgrCompanyRow(intCount).Cells("colServer").Value, dgrCompanyRow(intCount).Cells("colWebServer").Value, Me.nicCloudConsole, UpDownHours.Value * 60 * 60, dgrCompanyRow(intCount), dgrStatusRow(intCount))
                             UploadThreads(intCount) = New Thread(AddressOf clsUploads(intCount).StartUpload)
                             ' StartUpload connects on its own thread, so the window stays free and
                             ' a Stop can reach the worker while it connects.
@@ -101,14 +100,14 @@ Partial Public Class frmCloudSyncV2
     ''' </summary>
     Private Sub TakeAction(ByVal ActionType As Integer)
         Try
-            If ActionType = 1 Then
+            If ActionType = ACTION.KEEPALL Then
                 Me.TabControl1.SelectTab("tpgUpload")
                 Me.TabControl1.TabPages("tpgUpload").Focus()
 
                 For intCount = 0 To Me.dgvUpload.RowCount - 1
                     Me.dgvUpload.Rows(intCount).Visible = True
                 Next
-            ElseIf ActionType = 2 Then
+            ElseIf ActionType = ACTION.KEEPACTIVE Then
                 Me.TabControl1.SelectTab("tpgUpload")
                 Me.TabControl1.TabPages("tpgUpload").Focus()
 
@@ -134,13 +133,12 @@ Partial Public Class frmCloudSyncV2
             ElseIf ActionType = 4 Then
                 Me.TabControl1.SelectTab("tpgStatus")
                 Me.TabControl1.TabPages("tpgStatus").Focus()
-            ElseIf ActionType = 5 Then
+            ElseIf ActionType = ACTION.SETTINGS Then
                 Me.TabControl1.SelectTab("tpgSettings")
                 Me.TabControl1.TabPages("tpgSettings").Focus()
             End If
         Catch ex As Exception
-            Dim nicClour As NotifyIcon = nicCloudConsole
-            nicClour.ShowBalloonTip(3000, "NorreLor", ex.Message, ToolTipIcon.Error)
+            nicCloudConsole.ShowBalloonTip(3000, "NorreLor", ex.Message, ToolTipIcon.Error)
             Exit Sub
         End Try
     End Sub
@@ -288,9 +286,7 @@ Partial Public Class frmCloudSyncV2
         Catch ex As Exception
             ' Any error ends the method with a log entry. Settings saved before the failure stay
             ' saved.
-            Dim strError As String
-            strError = ex.Message
-            AddLog("Could not apply settings : " & strError, True)
+            AddLog("Could not apply settings : " & ex.Message, True)
         End Try
 
     End Sub
@@ -453,7 +449,7 @@ Partial Public Class frmCloudSyncV2
         End Try
     End Sub
 
-    Private Sub Button6_Click(sender As Object, e As EventArgs) Handles Button6.Click
+    Private Sub btnMinimizeToTray_Click(sender As Object, e As EventArgs) Handles btnMinimizeToTray.Click
         ' Minimize to Sys tray: hides the window as closing it does; the tray menu's Open shows it.
         Me.Hide()
     End Sub

@@ -14,10 +14,8 @@ Partial Public Class frmCloudSyncV2
                         ' to both grids together so the indexes line up.
                         dgrStatusRow(i) = dgvStatus.Rows(i)
                         If dgrCompanyRow(i) IsNot Nothing Then
-                            ' Hours from the spin box become seconds, so 2 hours gives 7200. The
-                            ' value is kept as a string and turned back into a number by Val.
-                            Dim intTimerCountSeconds As String = UpDownHours.Value * 60 * 60
-                            clsUploads(i) = New clsUpload(dgrCompanyRow(i).Cells("colCompany").Value, dgrCompanyRow(i).Cells("colWebDB").Value, dgrCompanyRow(i).Cells("colServer").Value, dgrCompanyRow(i).Cells("colWebServer").Value, nicCloudConsole, Val(intTimerCountSeconds), dgrCompanyRow(i), dgrStatusRow(i))
+                            ' Hours from the spin box become seconds, so 2 hours gives 7200.
+                            clsUploads(i) = New clsUpload(dgrCompanyRow(i).Cells("colCompany").Value, dgrCompanyRow(i).Cells("colWebDB").Value, dgrCompanyRow(i).Cells("colServer").Value, dgrCompanyRow(i).Cells("colWebServer").Value, nicCloudConsole, UpDownHours.Value * 60 * 60, dgrCompanyRow(i), dgrStatusRow(i))
                             clsUploads(i).UploadData()
                             clsUploads(i) = Nothing
 
@@ -82,7 +80,7 @@ Partial Public Class frmCloudSyncV2
         blnStopSync = False
     End Sub
     Private Function SetConnection() As Boolean
-        Dim strReadText As System.IO.StreamReader = Nothing
+        Dim objReader As System.IO.StreamReader = Nothing
         Try
             Dim intCount As Integer = 0
             Dim strLocalConnection As String = ""
@@ -92,10 +90,10 @@ Partial Public Class frmCloudSyncV2
                 ' missing settings file leaves only the empty first slot.
                 ReDim strAppSettings(0)
                 If System.IO.File.Exists(strAppSettingsFile) Then
-                    strReadText = My.Computer.FileSystem.OpenTextFileReader(strAppSettingsFile)
+                    objReader = My.Computer.FileSystem.OpenTextFileReader(strAppSettingsFile)
                     Do
                         Try
-                            strLocalConnection = strReadText.ReadLine
+                            strLocalConnection = objReader.ReadLine
                             If strLocalConnection IsNot Nothing Then
                                 If Not strLocalConnection = "" Then
                                     If Not strAppSettings Is Nothing Then
@@ -121,18 +119,18 @@ Partial Public Class frmCloudSyncV2
             End Try
             ' The settings reader is closed before the variable is reused for the credentials
             ' file. The outer catch only closes the reader open at that time.
-            If Not strReadText Is Nothing Then
-                strReadText.Close()
-                strReadText.Dispose()
-                strReadText = Nothing
+            If Not objReader Is Nothing Then
+                objReader.Close()
+                objReader.Dispose()
+                objReader = Nothing
             End If
 
             ' A missing credentials file throws here. The outer catch logs it and returns False
             ' without touching the grids.
-            strReadText = My.Computer.FileSystem.OpenTextFileReader(strCredentialsFileName)
+            objReader = My.Computer.FileSystem.OpenTextFileReader(strCredentialsFileName)
             Do
                 Try
-                    strLocalConnection = strReadText.ReadLine
+                    strLocalConnection = objReader.ReadLine
                     ' The credentials file may use either "///" or "^^^" as separator, and all
                     ' later splitting uses "^^^".
                     If strLocalConnection IsNot Nothing Then strLocalConnection = strLocalConnection.Replace("///", "^^^")
@@ -186,7 +184,7 @@ Partial Public Class frmCloudSyncV2
                     AddLog("Check cloud settings configuration file for incorrect parameters. Error details : " & Err.Description, True)
                 End Try
             Loop Until strLocalConnection Is Nothing
-            strReadText.Close()
+            objReader.Close()
 
             ' Upload objects and thread slots are created afresh, so references from an earlier
             ' load are discarded. The row arrays keep their previous entries.
@@ -201,16 +199,16 @@ Partial Public Class frmCloudSyncV2
             dgvUpload.Font = New Font("Tahoma", 10)
             dgvStatus.Font = New Font("Tahoma", 10)
             dgvUpload.AutoSizeRowsMode = DataGridViewAutoSizeRowsMode.None
-            Dim btnColumn As DataGridViewCellStyle = New DataGridViewCellStyle()
-            btnColumn.Font = New Font("Webdings", 35)
-            btnColumn.Alignment = DataGridViewContentAlignment.MiddleCenter
+            Dim objStartCellStyle As DataGridViewCellStyle = New DataGridViewCellStyle()
+            objStartCellStyle.Font = New Font("Webdings", 35)
+            objStartCellStyle.Alignment = DataGridViewContentAlignment.MiddleCenter
             If intCount > 0 Then
 
                 For i As Integer = 0 To intCount - 1
                     Try
                         ' A slot with any empty field gets no row. A slot left Nothing by a bad
                         ' line throws here and is logged by the catch below.
-                        If strLocalDB(i).ToString = "" = False And strLocalServer(i).ToString = "" = False And strWebDB(i).ToString = "" = False And strWebServer(i).ToString = "" = False Then
+                        If strLocalDB(i).ToString <> "" And strLocalServer(i).ToString <> "" And strWebDB(i).ToString <> "" And strWebServer(i).ToString <> "" Then
 
                             dgvUpload.Rows.Add()
                             dgrCompanyRow(i) = dgvUpload.Rows(dgvUpload.RowCount - 1)
@@ -223,7 +221,7 @@ Partial Public Class frmCloudSyncV2
                             ' The cell uses the Webdings style, so this text is drawn as a glyph
                             ' rather than a digit.
                             dgrCompanyRow(i).Cells("colStart").Value = "4"
-                            dgrCompanyRow(i).Cells("colStart").Style = btnColumn
+                            dgrCompanyRow(i).Cells("colStart").Style = objStartCellStyle
 
                             dgvStatus.Rows.Add()
                             dgrStatusRow(i) = dgvStatus.Rows(dgvStatus.RowCount - 1)
@@ -288,9 +286,9 @@ Partial Public Class frmCloudSyncV2
         Catch ex As Exception
             AddLog("Credentials fetching failed. Details : " & ex.Message, True)
             nicCloudConsole.ShowBalloonTip(1000, "NorreLor", "Credentials fetching failed. Details : " & Err.Description, ToolTipIcon.Info)
-            If strReadText IsNot Nothing Then
-                strReadText.Close()
-                strReadText.Dispose()
+            If objReader IsNot Nothing Then
+                objReader.Close()
+                objReader.Dispose()
             End If
             Return False
         End Try

@@ -64,7 +64,7 @@ Partial Class frmCloudSyncV2
     Friend WithEvents dtpSyncStartTime As DCSCustomControls.DateTimePickerDCS
     Friend WithEvents dtpSyncEndTime As DCSCustomControls.DateTimePickerDCS
     Friend WithEvents PictureBox1 As PictureBox
-    Friend WithEvents Button6 As Button
+    Friend WithEvents btnMinimizeToTray As Button
     Friend WithEvents LabelDCS19 As DCSCustomControls.LabelDCS
     Friend WithEvents cmsServer As ContextMenuStrip
 End Class

@@ -88,7 +88,7 @@ Partial Class frmCloudSyncV2
         Me.LabelDCS15 = New DCSCustomControls.LabelDCS()
         Me.LabelDCS14 = New DCSCustomControls.LabelDCS()
         Me.LabelDCS16 = New DCSCustomControls.LabelDCS()
-        Me.Button6 = New System.Windows.Forms.Button()
+        Me.btnMinimizeToTray = New System.Windows.Forms.Button()
         Me.PictureBox1 = New System.Windows.Forms.PictureBox()
         Me.cmsServer = New System.Windows.Forms.ContextMenuStrip(Me.components)
         Me.StartToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
@@ -1098,7 +1098,7 @@ Partial Class frmCloudSyncV2
         Me.TableLayoutPanelDCS3.Controls.Add(Me.LabelDCS15, 1, 0)
         Me.TableLayoutPanelDCS3.Controls.Add(Me.LabelDCS14, 0, 0)
         Me.TableLayoutPanelDCS3.Controls.Add(Me.LabelDCS16, 2, 0)
-        Me.TableLayoutPanelDCS3.Controls.Add(Me.Button6, 4, 0)
+        Me.TableLayoutPanelDCS3.Controls.Add(Me.btnMinimizeToTray, 4, 0)
         Me.TableLayoutPanelDCS3.Dock = System.Windows.Forms.DockStyle.Fill
         Me.TableLayoutPanelDCS3.Location = New System.Drawing.Point(3, 453)
         Me.TableLayoutPanelDCS3.Name = "TableLayoutPanelDCS3"
@@ -1150,17 +1150,17 @@ Partial Class frmCloudSyncV2
         Me.LabelDCS16.TabIndex = 2
         Me.LabelDCS16.Text = "InventoryBiz ERP/ Restaurant"
         '
-        'Button6
+        'btnMinimizeToTray
         '
-        Me.Button6.Dock = System.Windows.Forms.DockStyle.Fill
-        Me.Button6.FlatStyle = System.Windows.Forms.FlatStyle.System
-        Me.Button6.Font = New System.Drawing.Font("Segoe UI", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
-        Me.Button6.Location = New System.Drawing.Point(483, 3)
-        Me.Button6.Name = "Button6"
-        Me.Button6.Size = New System.Drawing.Size(114, 41)
-        Me.Button6.TabIndex = 3
-        Me.Button6.Text = "Minimize to Sys tray"
-        Me.Button6.UseVisualStyleBackColor = True
+        Me.btnMinimizeToTray.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.btnMinimizeToTray.FlatStyle = System.Windows.Forms.FlatStyle.System
+        Me.btnMinimizeToTray.Font = New System.Drawing.Font("Segoe UI", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.btnMinimizeToTray.Location = New System.Drawing.Point(483, 3)
+        Me.btnMinimizeToTray.Name = "btnMinimizeToTray"
+        Me.btnMinimizeToTray.Size = New System.Drawing.Size(114, 41)
+        Me.btnMinimizeToTray.TabIndex = 3
+        Me.btnMinimizeToTray.Text = "Minimize to Sys tray"
+        Me.btnMinimizeToTray.UseVisualStyleBackColor = True
         '
         'PictureBox1
         '

@@ -12,7 +12,7 @@ Partial Public Class frmCloudSyncV2
         PanelBackupConfig.Visible = True
     End Sub
 
-    Private Sub RadioButton2_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles opttwice.CheckedChanged
+    Private Sub opttwice_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles opttwice.CheckedChanged
         PanelBackupConfig.Visible = False
     End Sub
 
@@ -73,10 +73,8 @@ Partial Public Class frmCloudSyncV2
         Try
 
             'panel client data
-            Dim cnt As Integer
             ' Clears the selection highlight on every item. This does not change the check state.
-            cnt = clstTransactions.Items.Count - 1
-            For i As Integer = 0 To cnt
+            For i As Integer = 0 To clstTransactions.Items.Count - 1
                 clstTransactions.SetSelected(i, False)
             Next
 
@@ -135,19 +133,19 @@ Partial Public Class frmCloudSyncV2
 
 
             'Client data page
-            Dim strSyncType = GetAppSettings("SyncType", True)
+            Dim strSetting = GetAppSettings("SyncType", True)
             tsSyncData.Checked = True
             ' Only the exact text "False" turns data sync off. Any other stored value keeps it on.
-            If strSyncType = "False" Then
+            If strSetting = "False" Then
                 tsSyncData.Checked = False
             End If
 
 
             Dim transArr() As String
-            strSyncType = GetAppSettings("Vouchers", "Sales")
+            strSetting = GetAppSettings("Vouchers", "Sales")
             ' Each entry must match a list item's text exactly. A space after a comma or a case
             ' difference means that item is not checked.
-            transArr = Split(strSyncType, ",")
+            transArr = Split(strSetting, ",")
             clstTransactions.SetItemChecked(0, False)
             For i = 0 To transArr.GetUpperBound(0)
 
@@ -165,24 +163,24 @@ Partial Public Class frmCloudSyncV2
 
             ' The defaults here are the control values set above, so a missing key keeps them.
             ' Those defaults must be assigned before these reads.
-            strSyncType = GetAppSettings("SyncStartDate", dtpSyncStartDate.Value)
-            dtpSyncStartDate.Value = CDate(strSyncType)
-            strSyncType = GetAppSettings("SyncEndDate", dtpSyncEndDate.Value)
-            dtpSyncEndDate.Value = CDate(strSyncType)
-            strSyncType = GetAppSettings("SyncStartTime", dtpSyncStartTime.Value)
-            dtpSyncStartTime.Value = CDate(strSyncType)
-            strSyncType = GetAppSettings("SyncEndTime", dtpSyncEndTime.Value)
-            dtpSyncEndTime.Value = CDate(strSyncType)
+            strSetting = GetAppSettings("SyncStartDate", dtpSyncStartDate.Value)
+            dtpSyncStartDate.Value = CDate(strSetting)
+            strSetting = GetAppSettings("SyncEndDate", dtpSyncEndDate.Value)
+            dtpSyncEndDate.Value = CDate(strSetting)
+            strSetting = GetAppSettings("SyncStartTime", dtpSyncStartTime.Value)
+            dtpSyncStartTime.Value = CDate(strSetting)
+            strSetting = GetAppSettings("SyncEndTime", dtpSyncEndTime.Value)
+            dtpSyncEndTime.Value = CDate(strSetting)
 
-            strSyncType = GetAppSettings("SyncInterval", UpDownHours.Value)
+            strSetting = GetAppSettings("SyncInterval", UpDownHours.Value)
             ' A stored value outside the control's Minimum and Maximum throws. That skips the day
             ' settings.
-            UpDownHours.Value = CDec(strSyncType)
+            UpDownHours.Value = CDec(strSetting)
 
-            strSyncType = GetAppSettings("SyncDays", "Monday;Tuesday;Wednesday;Thursday;Friday")
+            strSetting = GetAppSettings("SyncDays", "Monday;Tuesday;Wednesday;Thursday;Friday")
             ' The default weekday string is set directly. Any other value clears all days first,
             ' and the loop below checks only the names it finds.
-            If strSyncType = "Monday;Tuesday;Wednesday;Thursday;Friday" Then
+            If strSetting = "Monday;Tuesday;Wednesday;Thursday;Friday" Then
                 chkSunday.Checked = False
                 chkMonday.Checked = True
                 chkTuesday.Checked = True
@@ -202,7 +200,7 @@ Partial Public Class frmCloudSyncV2
 
 
             Dim daysArr() As String
-            daysArr = Split(strSyncType, ";")
+            daysArr = Split(strSetting, ";")
 
             For i = 0 To daysArr.GetUpperBound(0)
 
@@ -269,7 +267,7 @@ Partial Public Class frmCloudSyncV2
         End Try
 
         Try
-            Me.Font = New Font("Segoe UI", Convert.ToSingle(13), FontStyle.Regular)
+            Me.Font = New Font("Segoe UI", 13, FontStyle.Regular)
 
             Windows.Forms.Control.CheckForIllegalCrossThreadCalls = False
             blnStartSync = SetConnection()

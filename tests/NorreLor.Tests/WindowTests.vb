@@ -7,7 +7,7 @@ Public Class WindowTests
             Assert.False(form.Visible)
             Assert.False(form.IsDisposed)
             form.Show()
-            ClickOn(form.Button6)
+            ClickOn(form.btnMinimizeToTray)
             Assert.False(form.Visible)
             ' Logging off or shutting down Windows closes it.
             Dim shutdown As New FormClosingEventArgs(CloseReason.WindowsShutDown, False)
