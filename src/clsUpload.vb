@@ -21,7 +21,7 @@ Public Class clsUpload
     Private timeforupload As DateTime
     Dim StartType, Schedule, SyncType, Vouchers, SyncStartDate, SyncEndDate As String
     Dim SyncStartTime, SyncEndTime, SyncInterval, SyncDays As String
-    Function EstablisConnections() As String
+    Function EstablishConnections() As String
 
         Dim strError As String = "" ' Error if any connection not established
         Try
@@ -36,7 +36,7 @@ Public Class clsUpload
             Try
                 mcnLocal.ShowExceptionAutomatically = False
                 mcnLocal = New sqlControl("Data Source=" & mstrLocalServer & ";Initial Catalog=" & mstrLocalDB & ";User ID=sa;Password=YOUR_DB_PASSWORD")
-                mcnLocal.n = mNotiIcon
+                mcnLocal.nicBalloon = mNotiIcon
             Catch ex As Exception
                 Try
                     If mcnLocal.Exception <> "" Then
@@ -50,7 +50,7 @@ Public Class clsUpload
             Try
                 mcnLocalUpdate.ShowExceptionAutomatically = False
                 mcnLocalUpdate = New sqlControl("Data Source=" & mstrLocalServer & ";Initial Catalog=" & mstrLocalDB & ";User ID=sa;Password=YOUR_DB_PASSWORD")
-                mcnLocalUpdate.n = mNotiIcon
+                mcnLocalUpdate.nicBalloon = mNotiIcon
             Catch ex As Exception
                 Try
                     If mcnLocalUpdate.Exception <> "" Then
@@ -69,7 +69,7 @@ Public Class clsUpload
             End Try
             mcnWeb.ShowExceptionAutomatically = False
             mcnWeb = New sqlControl("Data Source=" & mstrWebServer & ";Initial Catalog=" & mstrWebDB & ";User ID=sa;Password=YOUR_DB_PASSWORD")
-            mcnWeb.n = mNotiIcon
+            mcnWeb.nicBalloon = mNotiIcon
             If mcnWeb.Exception <> "" Then
                 AddLog("Unable to connect " & mstrWebServer & " to Company : " & mstrWebDB, True)
                 strError = strError & mstrWebServer & " : Connection could not be established ; "
@@ -87,10 +87,10 @@ Public Class clsUpload
         Try
             Dim strError As String = ""
             If mcnLocal Is Nothing Or mcnWeb Is Nothing Then
-                strError = EstablisConnections()
+                strError = EstablishConnections()
             End If
             If mcnLocal.connection.ConnectionString = "" Or mcnWeb.connection.ConnectionString = "" Then
-                strError = EstablisConnections()
+                strError = EstablishConnections()
             End If
             If strError = "" And mcnWeb.connection.State = ConnectionState.Open And mcnLocal.connection.State = ConnectionState.Open Then
                 tmr.Enabled = True
@@ -116,10 +116,10 @@ Public Class clsUpload
         End Try
     End Sub
     Public Function UploadData() As Boolean
-        Dim strError As String = ""
+        Dim strUniqueIds As String = ""
         Try
             If mcnWeb.connection.State = ConnectionState.Closed Or mcnWeb.connection.State = ConnectionState.Broken Or mcnLocal.connection.State = ConnectionState.Closed Or mcnLocal.connection.State = ConnectionState.Broken Then
-                Dim strConnError = EstablisConnections()
+                Dim strConnError = EstablishConnections()
                 If strConnError <> "" Then
                     mdgvStatus.Cells("colStatusLastUploadStatus").Value = "Connection error"
                     mdgvRow.Cells("colProgress").Value = "0 % Connection could not be established"
@@ -195,7 +195,7 @@ Public Class clsUpload
             mdgvRow.Cells("colProgress").Value = "30 % Completed"
             mdgvStatus.Cells("colStatusStatus").Value = Val(mdgvRow.Cells("colProgress").Value) & " %"
             AddLog(mdgvRow.Cells("colProgress").Value, True)
-            Dim empty As String = ",tblMobileSales,tblMobilePurchase,tblMobileStockJournal,tblUserMaster,tblAnalysis,tblStock,tblUserLog,tblLedger,tblMobileOrder,"
+            Dim strAllTables As String = ",tblMobileSales,tblMobilePurchase,tblMobileStockJournal,tblUserMaster,tblAnalysis,tblStock,tblUserLog,tblLedger,tblMobileOrder,"
             Dim available As String = ""
 
 
@@ -206,9 +206,9 @@ Public Class clsUpload
                     mcnWeb.MoveNext()
                 Loop
                 available = available & ","
-                CreateTables(empty, available)
+                CreateTables(strAllTables, available)
             Else
-                CreateTables(empty, available) ' create all tables
+                CreateTables(strAllTables, available) ' create all tables
             End If
             mdgvRow.Cells("colProgress").Value = "35 % Completed"
             mdgvStatus.Cells("colStatusStatus").Value = Val(mdgvRow.Cells("colProgress").Value) & " %"
@@ -270,7 +270,7 @@ Public Class clsUpload
             System.Windows.Forms.Application.DoEvents()
 
             If blnClearAll Then
-                CreateTables(empty, "", True)
+                CreateTables(strAllTables, "", True)
                 mdgvRow.Cells("colProgress").Value = "40 % (All data cleared from server)"
                 AddLog(mdgvRow.Cells("colProgress").Value, True)
                 System.Windows.Forms.Application.DoEvents()
@@ -310,7 +310,7 @@ Public Class clsUpload
                 mcnLocal.Execute("update tblMobileSyncStatus set status='Done' , SyncStatus = 0  where TableName='User'")
             End If
 
-            strError = ""
+            strUniqueIds = ""
             mdgvRow.Cells("colProgress").Value = "50 % Completed"
             mdgvStatus.Cells("colStatusStatus").Value = Val(mdgvRow.Cells("colProgress").Value) & " %"
             AddLog(mdgvRow.Cells("colProgress").Value, True)
@@ -319,10 +319,10 @@ Public Class clsUpload
             If blnUploadSales Then
                 mcnLocal.Open("select UniqueId  ,refid, Action ,InvID ,Invdate , InvNo, CustomerName, " & " OrderTableName, SalesMan, VchTypeID, ParentID, VchTYpe, " & " Costcenter, Area, CategoryName, ManufacturerName,ItemName , " & "Qty, Cancelled , TotalValue,TaxMode,GSTType,BillType, IBillAmt, Email, MobileNo,LID," & " TaxAmt,Taxper, CustomerEntryDate,ROL ,  QOH ,blnhold from VwMSSales  order by uniqueid ")
                 Do While mcnLocal.eof = False
-                    If strError = "" Then
-                        strError = mcnLocal.Item("UniqueId")
+                    If strUniqueIds = "" Then
+                        strUniqueIds = mcnLocal.Item("UniqueId")
                     Else
-                        strError = strError & "," & mcnLocal.Item("UniqueId")
+                        strUniqueIds = strUniqueIds & "," & mcnLocal.Item("UniqueId")
                     End If
                     If Trim(mcnLocal.Item("Action") & "") = "1Insert" Then
                         If Val(mcnLocal.Item("invid") & "") = 0 Then
@@ -369,10 +369,10 @@ Public Class clsUpload
                 mcnLocal.Open("select UniqueId  ,refid, Action,InvID ,Invdate , InvNo, SupplierName, " & " SalesMan, VchTypeID, ParentID, VchTYpe, " & " Costcenter, area, CategoryName,  ManufacturerName,ItemName , " & "Qty, Cancelled , TotalValue,TaxMode,GSTType,BillType, IBillAmt, Email, MobileNo,LID," & " TaxAmt,Taxper,  CustomerEntryDate,ROL ,  QOH ,blnhold  from VwMSPurchase order by uniqueid ")
 
                 Do While mcnLocal.eof = False
-                    If strError = "" Then
-                        strError = mcnLocal.Item("UniqueId")
+                    If strUniqueIds = "" Then
+                        strUniqueIds = mcnLocal.Item("UniqueId")
                     Else
-                        strError = strError & "," & mcnLocal.Item("UniqueId")
+                        strUniqueIds = strUniqueIds & "," & mcnLocal.Item("UniqueId")
                     End If
                     If Trim(mcnLocal.Item("Action")) = "1Insert" Then
                         If Val(mcnLocal.Item("invid") & "") = 0 Then
@@ -741,11 +741,11 @@ Public Class clsUpload
                     Or Date.Today.DayOfWeek = DayOfWeek.Sunday And InStr(SyncDays, ";Sunday;") > 0 _
                     Or Replace(SyncDays, ";", "") = "" Then
                     If mdgvStatus.Cells("colStatusLastUploaded").Value <> "" Then
-                        Dim intHours As DateTime = DateAdd(DateInterval.Hour, Val(SyncInterval), CDate((Format(CDate(mdgvStatus.Cells("colStatusLastUploaded").Value), "dd/MMM/yyyy hh:mm:ss tt"))))
+                        Dim dtNextUpload As DateTime = DateAdd(DateInterval.Hour, Val(SyncInterval), CDate((Format(CDate(mdgvStatus.Cells("colStatusLastUploaded").Value), "dd/MMM/yyyy hh:mm:ss tt"))))
                         If CDate((Format(CDate(mdgvStatus.Cells("colStatusLastUploaded").Value), "dd/MMM/yyyy hh:mm:ss tt"))) >= Format(Date.Now, "dd/MMM/yyyy") & " " & Format(CDate(SyncStartTime), "hh:mm:ss tt") _
                             And CDate((Format(CDate(mdgvStatus.Cells("colStatusLastUploaded").Value), "dd/MMM/yyyy hh:mm:ss tt"))) < Format(Date.Now, "dd/MMM/yyyy") & " " & Format(CDate(SyncEndTime), "hh:mm:ss tt") Then
 
-                            If Format(Date.Now, "dd/MMM/yyyy") & " " & Format(CDate(SyncEndTime), "hh:mm:ss tt") < intHours Then
+                            If Format(Date.Now, "dd/MMM/yyyy") & " " & Format(CDate(SyncEndTime), "hh:mm:ss tt") < dtNextUpload Then
                                 mdgvRow.Cells("colProgress").Value = " Schedule " & Cnt & " completed. Waiting for next schedule. "
                                 blnTimerInProgress = False
                                 Exit Sub
@@ -960,7 +960,7 @@ L0:
         If (encryptedtext = "") Then
             Return "admin"
         End If
-        New1("")
+        SetKey("")
         Dim encryptedBytes() As Byte = Convert.FromBase64String(encryptedtext)
         Dim ms As New MemoryStream()
         Dim cs As New CryptoStream(ms, TripleDes.CreateDecryptor(), CryptoStreamMode.Write)
@@ -977,7 +977,7 @@ L0:
         ReDim Preserve hash(length - 1)
         Return hash
     End Function
-    Public Sub New1(ByVal key As String)
+    Public Sub SetKey(ByVal key As String)
         TripleDes.Key = TruncateHash(key, TripleDes.KeySize \ 8)
         TripleDes.IV = TruncateHash("", TripleDes.BlockSize \ 8)
     End Sub

@@ -41,10 +41,10 @@ Module mdlMain
         Catch ex As Exception
             ' A NotifyIcon shows a balloon only with an icon and while visible; it is disposed
             ' when the balloon closes.
-            Dim n As New NotifyIcon With {.Icon = SystemIcons.Error, .Visible = True}
-            AddHandler n.BalloonTipClosed, Sub() n.Dispose()
-            AddHandler n.BalloonTipClicked, Sub() n.Dispose()
-            n.ShowBalloonTip(3000, "NorreLor", ex.Message, ToolTipIcon.Error)
+            Dim nicBalloon As New NotifyIcon With {.Icon = SystemIcons.Error, .Visible = True}
+            AddHandler nicBalloon.BalloonTipClosed, Sub() nicBalloon.Dispose()
+            AddHandler nicBalloon.BalloonTipClicked, Sub() nicBalloon.Dispose()
+            nicBalloon.ShowBalloonTip(3000, "NorreLor", ex.Message, ToolTipIcon.Error)
             Return False
         End Try
     End Function
@@ -69,7 +69,7 @@ Module mdlMain
 
             ' "hh" is a 12-hour clock with no AM/PM marker, so morning and evening entries
             ' look alike.
-            Dim strDB As String = Format$(Date.Today, "dd-MMM-yyyy").ToString & " " & Format(TimeOfDay, "hh:mm:ss").ToString
+            Dim strTimestamp As String = Format$(Date.Today, "dd-MMM-yyyy") & " " & Format(TimeOfDay, "hh:mm:ss")
             If objStreamWriter IsNot Nothing Then
                 objStreamWriter.Close()
                 objStreamWriter.Dispose()
@@ -83,10 +83,10 @@ Module mdlMain
                 If blnError = True Then
                     objStreamWriter.WriteLine("**********Error Line Starts***************")
                     ' The extra Environment.NewLine leaves a blank line after each entry.
-                    objStreamWriter.WriteLine(strDB & "   " & strLog & Environment.NewLine)
+                    objStreamWriter.WriteLine(strTimestamp & "   " & strLog & Environment.NewLine)
                     objStreamWriter.WriteLine("**********Error Line Ends***************")
                 Else
-                    objStreamWriter.WriteLine(strDB & "   " & strLog & Environment.NewLine)
+                    objStreamWriter.WriteLine(strTimestamp & "   " & strLog & Environment.NewLine)
                 End If
             End If
             objStreamWriter.Close()

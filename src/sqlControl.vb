@@ -5,7 +5,7 @@ Imports System.Data.SqlClient
 ''' thrown, except when opening the connection.
 ''' </summary>
 Public Class sqlControl
-#Region "Varibles"
+#Region "Variables"
     Private cn As New SqlConnection
     Private mblnBeginTrans As Boolean
     Private mblnCommitTrans As Boolean
@@ -17,7 +17,7 @@ Public Class sqlControl
     ''' Shows every error balloon for this instance. A NotifyIcon without an icon shows none, so
     ''' clsUpload hands in the tray icon.
     ''' </summary>
-    Friend n As New NotifyIcon
+    Friend nicBalloon As New NotifyIcon
     Dim cmd As SqlCommand
     ''' <summary>
     ''' Bound to sqlDT by Open. Filter and Find(property, value) work on this view, not on
@@ -81,7 +81,7 @@ Public Class sqlControl
             Return fields(FieldName)
         End Get
         Set(ByVal value As String)
-            n.ShowBalloonTip(3000, "NorreLor", "A value cannot be set to a field with this property", ToolTipIcon.Error)
+            nicBalloon.ShowBalloonTip(3000, "NorreLor", "A value cannot be set to a field with this property", ToolTipIcon.Error)
         End Set
     End Property
     ''' <summary>
@@ -102,12 +102,12 @@ Public Class sqlControl
 
         Catch ex As Exception
             Me.Exception = ex.Message
-            n.ShowBalloonTip(3000, "NorreLor", Me.Exception, ToolTipIcon.Error)
+            nicBalloon.ShowBalloonTip(3000, "NorreLor", Me.Exception, ToolTipIcon.Error)
 
             Try
                 Throw ex
             Catch es As Exception
-                n.ShowBalloonTip(3000, "NorreLor", ex.Message, ToolTipIcon.Error)
+                nicBalloon.ShowBalloonTip(3000, "NorreLor", ex.Message, ToolTipIcon.Error)
             End Try
         End Try
     End Sub
@@ -245,7 +245,7 @@ Public Class sqlControl
             bsData.DataSource = sqlDT
 
 
-            Me.RecordCount = Val(sqlDA.Fill(sqlDT))
+            Me.RecordCount = sqlDA.Fill(sqlDT)
             If sqlDT.Rows.Count > 0 Then
                 Me.CurrentRow = 0
 
@@ -268,8 +268,7 @@ Public Class sqlControl
             ' When ThrowMessageOnNoRecordsAffected is set, an empty result counts as a failure
             ' and rolls back a transaction that Open started.
             If RecordCount <= 0 And mThrowMessageOnNoRecordsAffected = True Then
-                Dim ex As New Exception("Unexpected error occurred. No records were effected with the statement.")
-                Throw ex
+                Throw New Exception("Unexpected error occurred. No records were effected with the statement.")
             End If
         Catch ex As Exception
             If blnCommit = True Then
@@ -371,8 +370,7 @@ Public Class sqlControl
         Try
             RecordCount = cmd.ExecuteNonQuery()
             If RecordCount <= 0 And mThrowMessageOnNoRecordsAffected = True Then
-                Dim ex As New Exception("Unexpected error occurred. No records were effected with the statement.")
-                Throw ex
+                Throw New Exception("Unexpected error occurred. No records were effected with the statement.")
             End If
         Catch ex As Exception
             Try
@@ -410,7 +408,7 @@ Public Class sqlControl
             Return False
         End If
         If Report = True Then
-            n.ShowBalloonTip(3000, "NorreLor", Exception, ToolTipIcon.Error)
+            nicBalloon.ShowBalloonTip(3000, "NorreLor", Exception, ToolTipIcon.Error)
         End If
         Return True
     End Function
@@ -421,11 +419,11 @@ Public Class sqlControl
     ''' </summary>
     Public Function FieldCount() As Integer
         If sqlDT Is Nothing Then
-            n.ShowBalloonTip(3000, "NorreLor", "Please assign data to datarow.", ToolTipIcon.Error)
+            nicBalloon.ShowBalloonTip(3000, "NorreLor", "Please assign data to datarow.", ToolTipIcon.Error)
             Return 1
         End If
         If sqlDT.Rows.Count <= 0 Then
-            n.ShowBalloonTip(3000, "NorreLor", "Please assign data to datarow.", ToolTipIcon.Error)
+            nicBalloon.ShowBalloonTip(3000, "NorreLor", "Please assign data to datarow.", ToolTipIcon.Error)
             Return 0
         End If
 
@@ -442,11 +440,11 @@ Public Class sqlControl
     ''' </summary>
     Public Function FieldName(ByVal Index As Integer) As String
         If sqlDT Is Nothing Then
-            n.ShowBalloonTip(3000, "NorreLor", "Please assign data to datarow.", ToolTipIcon.Error)
+            nicBalloon.ShowBalloonTip(3000, "NorreLor", "Please assign data to datarow.", ToolTipIcon.Error)
             Return 1
         End If
         If Index < 0 Then
-            n.ShowBalloonTip(3000, "NorreLor", "Please assign data to datarow.", ToolTipIcon.Error)
+            nicBalloon.ShowBalloonTip(3000, "NorreLor", "Please assign data to datarow.", ToolTipIcon.Error)
             Return 1
         End If
         If Me.CheckBofEof(True) = True Then
@@ -463,11 +461,11 @@ Public Class sqlControl
     ''' </summary>
     Public Function fields(ByVal Index As Integer) As String
         If sqlDT Is Nothing Then
-            n.ShowBalloonTip(3000, "NorreLor", "Please assign data to datarow.", ToolTipIcon.Error)
+            nicBalloon.ShowBalloonTip(3000, "NorreLor", "Please assign data to datarow.", ToolTipIcon.Error)
             Return 1
         End If
         If Index < 0 Then
-            n.ShowBalloonTip(3000, "NorreLor", "Index should be greater than or equal to zero.", ToolTipIcon.Error)
+            nicBalloon.ShowBalloonTip(3000, "NorreLor", "Index should be greater than or equal to zero.", ToolTipIcon.Error)
             Return 1
         End If
         If Me.CheckBofEof(True) = True Then
@@ -483,11 +481,11 @@ Public Class sqlControl
     ''' </summary>
     Public Function fields(ByVal ColumnName As String) As String
         If sqlDT Is Nothing Then
-            n.ShowBalloonTip(3000, "NorreLor", "Please assign data to datarow.", ToolTipIcon.Error)
+            nicBalloon.ShowBalloonTip(3000, "NorreLor", "Please assign data to datarow.", ToolTipIcon.Error)
             Return 1
         End If
         If ColumnName.ToString = "" Then
-            n.ShowBalloonTip(3000, "NorreLor", "Please specify a columnname.", ToolTipIcon.Error)
+            nicBalloon.ShowBalloonTip(3000, "NorreLor", "Please specify a columnname.", ToolTipIcon.Error)
             Return 1
         End If
         If Me.CheckBofEof(True) = True Then
@@ -568,10 +566,9 @@ Public Class sqlControl
     Public Function Find(strProperty As String, ByVal Value As String) As Integer
         Try
 
-            Dim i As Integer = bsData.Find(strProperty, Value)
-            Return i
+            Return bsData.Find(strProperty, Value)
         Catch ex As Exception
-            n.ShowBalloonTip(3000, "NorreLor", ex.Message, ToolTipIcon.Error)
+            nicBalloon.ShowBalloonTip(3000, "NorreLor", ex.Message, ToolTipIcon.Error)
             Return -1
         End Try
     End Function
@@ -584,7 +581,7 @@ Public Class sqlControl
             bsData.Filter = strFilter
             Return True
         Catch ex As Exception
-            n.ShowBalloonTip(3000, "NorreLor", ex.Message, ToolTipIcon.Error)
+            nicBalloon.ShowBalloonTip(3000, "NorreLor", ex.Message, ToolTipIcon.Error)
             Return False
         End Try
     End Function
@@ -595,13 +592,13 @@ Public Class sqlControl
     Private Function CheckBofEof(Optional ByVal blnSuppressMessage As Boolean = False) As Boolean
         If Me.eof() Then
             If blnSuppressMessage = False Then
-                n.ShowBalloonTip(3000, "NorreLor", "EOF Reached", ToolTipIcon.Error)
+                nicBalloon.ShowBalloonTip(3000, "NorreLor", "EOF Reached", ToolTipIcon.Error)
             End If
             Return False
         End If
         If Me.bof() Then
             If blnSuppressMessage = False Then
-                n.ShowBalloonTip(3000, "NorreLor", "BOF reached", ToolTipIcon.Error)
+                nicBalloon.ShowBalloonTip(3000, "NorreLor", "BOF reached", ToolTipIcon.Error)
             End If
             Return False
         End If
@@ -616,7 +613,7 @@ Public Class sqlControl
         If sqlDT Is Nothing Then
             Return True
         End If
-        If Me.CurrentRow >= Val(sqlDT.Rows.Count.ToString) Or sqlDT.Rows.Count = 0 Then
+        If Me.CurrentRow >= sqlDT.Rows.Count Or sqlDT.Rows.Count = 0 Then
             Me.CurrentRow = sqlDT.Rows.Count
 
 
